@@ -1,0 +1,332 @@
+Imports Janus.Windows.CalendarCombo
+Imports Janus.Windows.CommandBars
+Imports Janus.Windows.Schedule
+Imports Janus.Windows.TimeLine
+Imports Janus.Windows.UI
+Imports System.Data.OleDb
+Imports System.Drawing.Color
+Imports System.ComponentModel
+
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class AppointmentsView
+    Inherits ScheduleView
+#Region " Windows Form Designer generated code "
+
+    'UserControl overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    Friend UiCommandBar1 As Janus.Windows.UI.CommandBars.UICommandBar
+    Friend ImageList1 As System.Windows.Forms.ImageList
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim scheduleLayout1 As Janus.Windows.Schedule.ScheduleLayout = New Janus.Windows.Schedule.ScheduleLayout()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(AppointmentsView))
+        Me.cmdDayView = New Janus.Windows.UI.CommandBars.UICommand("cmdDayView")
+        Me.cmdWorkWeek = New Janus.Windows.UI.CommandBars.UICommand("cmdWorkWeek")
+        Me.cmdWeek = New Janus.Windows.UI.CommandBars.UICommand("cmdWeek")
+        Me.cmdMonth = New Janus.Windows.UI.CommandBars.UICommand("cmdMonth")
+        Me.cmdDayView1 = New Janus.Windows.UI.CommandBars.UICommand("cmdDayView")
+        Me.cmdWorkWeek1 = New Janus.Windows.UI.CommandBars.UICommand("cmdWorkWeek")
+        Me.cmdWeek1 = New Janus.Windows.UI.CommandBars.UICommand("cmdWeek")
+        Me.cmdMonth1 = New Janus.Windows.UI.CommandBars.UICommand("cmdMonth")
+        Me.UiCommandBar1 = New Janus.Windows.UI.CommandBars.UICommandBar()
+        Me.cmdPageSetup2 = New Janus.Windows.UI.CommandBars.UICommand("cmdPageSetup")
+        Me.Separator1 = New Janus.Windows.UI.CommandBars.UICommand("Separator")
+        Me.ImageList1 = New System.Windows.Forms.ImageList(Me.components)
+        Me.UiCommandBar2 = New Janus.Windows.UI.CommandBars.UICommandBar()
+        Me.File1 = New Janus.Windows.UI.CommandBars.UICommand("cmdFile")
+        Me.cmdView1 = New Janus.Windows.UI.CommandBars.UICommand("cmdView")
+        Me.cmdFile = New Janus.Windows.UI.CommandBars.UICommand("cmdFile")
+        Me.cmdPageSetup1 = New Janus.Windows.UI.CommandBars.UICommand("cmdPageSetup")
+        Me.cmdView = New Janus.Windows.UI.CommandBars.UICommand("cmdView")
+        Me.cmdDayView2 = New Janus.Windows.UI.CommandBars.UICommand("cmdDayView")
+        Me.cmdWorkWeek2 = New Janus.Windows.UI.CommandBars.UICommand("cmdWorkWeek")
+        Me.cmdWeek2 = New Janus.Windows.UI.CommandBars.UICommand("cmdWeek")
+        Me.cmdMonth2 = New Janus.Windows.UI.CommandBars.UICommand("cmdMonth")
+        Me.Separator2 = New Janus.Windows.UI.CommandBars.UICommand("Separator")
+        Me.cmdPageSetup = New Janus.Windows.UI.CommandBars.UICommand("cmdPageSetup")
+        Me.dsNorthwind = New Janus.NorthwindDemo.NorthwindData()
+        CType(Me.Schedule, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.commandManager, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.TopRebar1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.TopRebar1.SuspendLayout()
+        CType(Me.BottomRebar1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.LeftRebar1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.RightRebar1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.UiCommandBar1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.UiCommandBar2, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.dsNorthwind, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'Schedule
+        '
+        Me.Schedule.AppointmentSettingsMember = "AppointmentLayout"
+        Me.Schedule.Date = New Date(2004, 3, 14, 0, 0, 0, 0)
+        Me.Schedule.DescriptionMember = "Description"
+        scheduleLayout1.LayoutString = resources.GetString("scheduleLayout1.LayoutString")
+        Me.Schedule.DesignTimeLayout = scheduleLayout1
+        Me.Schedule.EndTimeMember = "EndDate"
+        Me.Schedule.Location = New System.Drawing.Point(0, 54)
+        Me.Schedule.MultiOwner = True
+        Me.Schedule.OwnerMember = "OwnerID"
+        Me.Schedule.RecurrenceInfoMember = "RecurrencePattern"
+        Me.Schedule.Size = New System.Drawing.Size(576, 586)
+        Me.Schedule.StartTimeMember = "StartDate"
+        Me.Schedule.TextMember = "Subject"
+        AddHandler Me.Schedule.ViewChanged, AddressOf Me.Schedule_ViewChanged
+        AddHandler Me.Schedule.AppointmentDoubleClick, AddressOf Me.Schedule_AppointmentDoubleClick
+        AddHandler Me.Schedule.DoubleClick, AddressOf Me.Schedule_DoubleClick
+        '
+        'commandManager
+        '
+        Me.commandManager.CommandBars.AddRange(New Janus.Windows.UI.CommandBars.UICommandBar() {Me.UiCommandBar1, Me.UiCommandBar2})
+        Me.commandManager.Commands.AddRange(New Janus.Windows.UI.CommandBars.UICommand() {Me.cmdDayView, Me.cmdWorkWeek, Me.cmdWeek, Me.cmdMonth, Me.cmdFile, Me.cmdView, Me.cmdPageSetup})
+        Me.commandManager.EditContextMenu.SetUseJanusEditMenu(Me.Schedule, True)
+        Me.commandManager.ImageList = Me.ImageList1
+        AddHandler Me.commandManager.CommandClick, AddressOf Me.commandManager_CommandClick
+        '
+        'TopRebar1
+        '
+        Me.TopRebar1.BackColor = System.Drawing.SystemColors.Window
+        Me.TopRebar1.CommandBars.AddRange(New Janus.Windows.UI.CommandBars.UICommandBar() {Me.UiCommandBar1, Me.UiCommandBar2})
+        Me.TopRebar1.Controls.Add(Me.UiCommandBar1)
+        Me.TopRebar1.Controls.Add(Me.UiCommandBar2)
+        Me.TopRebar1.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.TopRebar1.Size = New System.Drawing.Size(576, 54)
+        '
+        'cmdDayView
+        '
+        Me.cmdDayView.Checked = Janus.Windows.UI.InheritableBoolean.True
+        Me.cmdDayView.CommandStyle = Janus.Windows.UI.CommandBars.CommandStyle.TextImage
+        Me.cmdDayView.Image = CType(resources.GetObject("cmdDayView.Image"), System.Drawing.Image)
+        Me.cmdDayView.Key = "cmdDayView"
+        Me.cmdDayView.Name = "cmdDayView"
+        Me.cmdDayView.Text = "Day"
+        '
+        'cmdWorkWeek
+        '
+        Me.cmdWorkWeek.CommandStyle = Janus.Windows.UI.CommandBars.CommandStyle.TextImage
+        Me.cmdWorkWeek.Image = CType(resources.GetObject("cmdWorkWeek.Image"), System.Drawing.Image)
+        Me.cmdWorkWeek.Key = "cmdWorkWeek"
+        Me.cmdWorkWeek.Name = "cmdWorkWeek"
+        Me.cmdWorkWeek.Text = "Work Week"
+        '
+        'cmdWeek
+        '
+        Me.cmdWeek.CommandStyle = Janus.Windows.UI.CommandBars.CommandStyle.TextImage
+        Me.cmdWeek.Image = CType(resources.GetObject("cmdWeek.Image"), System.Drawing.Image)
+        Me.cmdWeek.Key = "cmdWeek"
+        Me.cmdWeek.Name = "cmdWeek"
+        Me.cmdWeek.Text = "Week"
+        '
+        'cmdMonth
+        '
+        Me.cmdMonth.CommandStyle = Janus.Windows.UI.CommandBars.CommandStyle.TextImage
+        Me.cmdMonth.Image = CType(resources.GetObject("cmdMonth.Image"), System.Drawing.Image)
+        Me.cmdMonth.Key = "cmdMonth"
+        Me.cmdMonth.Name = "cmdMonth"
+        Me.cmdMonth.Text = "Month"
+        '
+        'cmdDayView1
+        '
+        Me.cmdDayView1.Key = "cmdDayView"
+        Me.cmdDayView1.MergeOrder = 3
+        Me.cmdDayView1.Name = "cmdDayView1"
+        '
+        'cmdWorkWeek1
+        '
+        Me.cmdWorkWeek1.Key = "cmdWorkWeek"
+        Me.cmdWorkWeek1.MergeOrder = 3
+        Me.cmdWorkWeek1.Name = "cmdWorkWeek1"
+        '
+        'cmdWeek1
+        '
+        Me.cmdWeek1.Key = "cmdWeek"
+        Me.cmdWeek1.MergeOrder = 3
+        Me.cmdWeek1.Name = "cmdWeek1"
+        '
+        'cmdMonth1
+        '
+        Me.cmdMonth1.Key = "cmdMonth"
+        Me.cmdMonth1.MergeOrder = 3
+        Me.cmdMonth1.Name = "cmdMonth1"
+        '
+        'UiCommandBar1
+        '
+        Me.UiCommandBar1.CommandManager = Me.commandManager
+        Me.UiCommandBar1.Commands.AddRange(New Janus.Windows.UI.CommandBars.UICommand() {Me.cmdPageSetup2, Me.Separator1, Me.cmdDayView1, Me.cmdWorkWeek1, Me.cmdWeek1, Me.cmdMonth1})
+        Me.UiCommandBar1.Key = "Standard"
+        Me.UiCommandBar1.Location = New System.Drawing.Point(0, 26)
+        Me.UiCommandBar1.MergeRowOrder = 2
+        Me.UiCommandBar1.Name = "UiCommandBar1"
+        Me.UiCommandBar1.RowIndex = 1
+        Me.UiCommandBar1.Size = New System.Drawing.Size(385, 28)
+        Me.UiCommandBar1.Text = "CommandBar1"
+        '
+        'cmdPageSetup2
+        '
+        Me.cmdPageSetup2.Key = "cmdPageSetup"
+        Me.cmdPageSetup2.MergeOrder = 1
+        Me.cmdPageSetup2.Name = "cmdPageSetup2"
+        '
+        'Separator1
+        '
+        Me.Separator1.CommandType = Janus.Windows.UI.CommandBars.CommandType.Separator
+        Me.Separator1.Key = "Separator"
+        Me.Separator1.MergeOrder = 3
+        Me.Separator1.Name = "Separator1"
+        '
+        'ImageList1
+        '
+        Me.ImageList1.ImageStream = CType(resources.GetObject("ImageList1.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        Me.ImageList1.TransparentColor = System.Drawing.Color.Transparent
+        Me.ImageList1.Images.SetKeyName(0, "")
+        Me.ImageList1.Images.SetKeyName(1, "")
+        Me.ImageList1.Images.SetKeyName(2, "")
+        Me.ImageList1.Images.SetKeyName(3, "")
+        '
+        'UiCommandBar2
+        '
+        Me.UiCommandBar2.CommandBarType = Janus.Windows.UI.CommandBars.CommandBarType.Menu
+        Me.UiCommandBar2.CommandManager = Me.commandManager
+        Me.UiCommandBar2.Commands.AddRange(New Janus.Windows.UI.CommandBars.UICommand() {Me.File1, Me.cmdView1})
+        Me.UiCommandBar2.Key = "MainMenu"
+        Me.UiCommandBar2.Location = New System.Drawing.Point(0, 0)
+        Me.UiCommandBar2.Name = "UiCommandBar2"
+        Me.UiCommandBar2.RowIndex = 0
+        Me.UiCommandBar2.Size = New System.Drawing.Size(576, 26)
+        Me.UiCommandBar2.Text = "CommandBar1"
+        '
+        'File1
+        '
+        Me.File1.Key = "cmdFile"
+        Me.File1.Name = "File1"
+        '
+        'cmdView1
+        '
+        Me.cmdView1.Key = "cmdView"
+        Me.cmdView1.Name = "cmdView1"
+        '
+        'cmdFile
+        '
+        Me.cmdFile.Commands.AddRange(New Janus.Windows.UI.CommandBars.UICommand() {Me.cmdPageSetup1})
+        Me.cmdFile.Key = "cmdFile"
+        Me.cmdFile.MergeType = Janus.Windows.UI.CommandBars.CommandMergeType.MergeItems
+        Me.cmdFile.Name = "cmdFile"
+        Me.cmdFile.Text = "&File"
+        '
+        'cmdPageSetup1
+        '
+        Me.cmdPageSetup1.Key = "cmdPageSetup"
+        Me.cmdPageSetup1.MergeOrder = 1
+        Me.cmdPageSetup1.Name = "cmdPageSetup1"
+        '
+        'cmdView
+        '
+        Me.cmdView.Commands.AddRange(New Janus.Windows.UI.CommandBars.UICommand() {Me.cmdDayView2, Me.cmdWorkWeek2, Me.cmdWeek2, Me.cmdMonth2, Me.Separator2})
+        Me.cmdView.Key = "cmdView"
+        Me.cmdView.MergeType = Janus.Windows.UI.CommandBars.CommandMergeType.MergeItems
+        Me.cmdView.Name = "cmdView"
+        Me.cmdView.Text = "&View"
+        '
+        'cmdDayView2
+        '
+        Me.cmdDayView2.Key = "cmdDayView"
+        Me.cmdDayView2.MergeOrder = 1
+        Me.cmdDayView2.Name = "cmdDayView2"
+        '
+        'cmdWorkWeek2
+        '
+        Me.cmdWorkWeek2.Key = "cmdWorkWeek"
+        Me.cmdWorkWeek2.MergeOrder = 1
+        Me.cmdWorkWeek2.Name = "cmdWorkWeek2"
+        '
+        'cmdWeek2
+        '
+        Me.cmdWeek2.Key = "cmdWeek"
+        Me.cmdWeek2.MergeOrder = 1
+        Me.cmdWeek2.Name = "cmdWeek2"
+        '
+        'cmdMonth2
+        '
+        Me.cmdMonth2.Key = "cmdMonth"
+        Me.cmdMonth2.MergeOrder = 1
+        Me.cmdMonth2.Name = "cmdMonth2"
+        '
+        'Separator2
+        '
+        Me.Separator2.CommandType = Janus.Windows.UI.CommandBars.CommandType.Separator
+        Me.Separator2.Key = "Separator"
+        Me.Separator2.MergeOrder = 1
+        Me.Separator2.Name = "Separator2"
+        '
+        'cmdPageSetup
+        '
+        Me.cmdPageSetup.Image = CType(resources.GetObject("cmdPageSetup.Image"), System.Drawing.Image)
+        Me.cmdPageSetup.Key = "cmdPageSetup"
+        Me.cmdPageSetup.Name = "cmdPageSetup"
+        Me.cmdPageSetup.Text = "Page Set&up"
+        '
+        'dsNorthwind
+        '
+        Me.dsNorthwind.DataSetName = "NorthwindData"
+        Me.dsNorthwind.SchemaSerializationMode = System.Data.SchemaSerializationMode.IncludeSchema
+        '
+        'AppointmentsView
+        '
+        Me.Name = "AppointmentsView"
+        Me.Size = New System.Drawing.Size(576, 640)
+        AddHandler Me.Load, AddressOf Me.AppointmentsView_Load
+        CType(Me.Schedule, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.commandManager, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.TopRebar1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.TopRebar1.ResumeLayout(False)
+        CType(Me.BottomRebar1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.LeftRebar1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.RightRebar1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.UiCommandBar1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.UiCommandBar2, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.dsNorthwind, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+
+#End Region
+
+    Friend cmdDayView As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdWorkWeek As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdWeek As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdMonth As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdDayView1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdWorkWeek1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdWeek1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdMonth1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend UiCommandBar2 As Janus.Windows.UI.CommandBars.UICommandBar
+    Friend File1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdFile As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdView As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdDayView2 As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdWorkWeek2 As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdWeek2 As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdMonth2 As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdPageSetup As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdPageSetup1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdView1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend cmdPageSetup2 As Janus.Windows.UI.CommandBars.UICommand
+    Friend Separator1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend Separator2 As Janus.Windows.UI.CommandBars.UICommand
+    Friend dsNorthwind As NorthwindData
+End Class
