@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports System.Data.Odbc
 
 ''' <summary>
 ''' Loads and saves appointments through a single table adapter.
@@ -44,14 +44,14 @@ Public Class AppointmentsDataProvider
     ''' After each insert that succeeds, the key the database generated is stored in
     ''' AppointmentID; failed rows are left as they are.
     ''' </summary>
-    Protected Overrides Sub OnRowUpdated(ByVal e As System.Data.OleDb.OleDbRowUpdatedEventArgs)
+    Protected Overrides Sub OnRowUpdated(ByVal e As System.Data.Odbc.OdbcRowUpdatedEventArgs)
         If e.Status <> UpdateStatus.ErrorsOccurred Then
             Dim identityValue As Int32 = 0
-            Dim selectIdentity As OleDbCommand = Nothing
+            Dim selectIdentity As OdbcCommand = Nothing
             If e.StatementType = StatementType.Insert Then
                 ' @@IDENTITY is scoped to a connection, so it has to run on the connection
                 ' that did the insert.
-                selectIdentity = New OleDbCommand("SELECT @@IDENTITY", AppointmentsTableAdapter1.Connection)
+                selectIdentity = New OdbcCommand("SELECT @@IDENTITY", AppointmentsTableAdapter1.Connection)
                 identityValue = Convert.ToInt32(selectIdentity.ExecuteScalar())
                 e.Row("AppointmentID") = identityValue
                 selectIdentity.Dispose()

@@ -3,7 +3,7 @@ Imports Janus.Windows.CommandBars
 Imports Janus.Windows.Schedule
 Imports Janus.Windows.TimeLine
 Imports Janus.Windows.UI
-Imports System.Data.OleDb
+Imports System.Data.Odbc
 Imports System.Drawing.Color
 Imports System.ComponentModel
 

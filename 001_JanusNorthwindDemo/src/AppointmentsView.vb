@@ -5,7 +5,7 @@ Imports Janus.Windows.TimeLine
 Imports Janus.Windows.UI
 
 #Region " Usings "
-Imports System.Data.OleDb
+Imports System.Data.Odbc
 Imports System.Drawing.Color
 
 #End Region
@@ -256,16 +256,16 @@ Public Class SuppliersDataProvider
             SuppliersProductsAdapter.Update(DirectCast(productsTable, NorthwindData.Suppliers_ProductsDataTable))
         End If
     End Sub
-    Protected Overrides Sub OnRowUpdated(ByVal e As System.Data.OleDb.OleDbRowUpdatedEventArgs)
+    Protected Overrides Sub OnRowUpdated(ByVal e As System.Data.Odbc.OdbcRowUpdatedEventArgs)
         If (e.Status = UpdateStatus.ErrorsOccurred) Then
         Else
             Dim id As Integer = 0
-            Dim command As OleDbCommand = Nothing
+            Dim command As OdbcCommand = Nothing
             If e.StatementType = StatementType.Insert Then
                 ' Runs on the suppliers adapter's own connection because @@IDENTITY returns
                 ' the last key generated on that connection; the new key is written back into
                 ' the row so product rows can refer to it.
-                command = New OleDbCommand("SELECT @@IDENTITY", Me.SuppliersTableAdapter1.Connection)
+                command = New OdbcCommand("SELECT @@IDENTITY", Me.SuppliersTableAdapter1.Connection)
                 id = Convert.ToInt32(command.ExecuteScalar())
                 e.Row.Item("SupplierID") = id
                 command.Dispose()

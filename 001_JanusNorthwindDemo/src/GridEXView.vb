@@ -1,6 +1,6 @@
 Imports Janus.Windows
 Imports Janus.Windows.GridEX
-Imports System.Data.OleDb
+Imports System.Data.Odbc
 Imports Janus.Windows.CalendarCombo
 Imports System.Text
 Imports Janus.Windows.UI.CommandBars

@@ -1,7 +1,7 @@
 Imports System
 Imports System.Data
 Imports System.Windows.Forms
-Imports System.Data.OleDb
+Imports System.Data.Odbc
 
 Public Class OrdersDataProvider
 	Inherits DataProvider
@@ -160,7 +160,7 @@ Public Class OrdersDataProvider
 	''' is necessary because updates happen in a separate
 	''' dialog from the Orders screen.
 	''' </summary>
-	Private Sub DetailsAdapter_RowUpdated(ByVal sender As Object, ByVal e As OleDbRowUpdatedEventArgs)
+	Private Sub DetailsAdapter_RowUpdated(ByVal sender As Object, ByVal e As OdbcRowUpdatedEventArgs)
 		If e.Status <> UpdateStatus.ErrorsOccurred Then
 			e.Row.AcceptChanges()
 		Else
@@ -171,15 +171,15 @@ Public Class OrdersDataProvider
 	''' <summary>
 	''' Gets new IDENTITY value to DataSet
 	''' </summary>
-	Protected Overrides Sub OnRowUpdated(ByVal e As OleDbRowUpdatedEventArgs)
+	Protected Overrides Sub OnRowUpdated(ByVal e As OdbcRowUpdatedEventArgs)
 		If e.Status <> UpdateStatus.ErrorsOccurred Then
 			Dim id As Integer = 0
 
-			Dim cmd As OleDbCommand = Nothing
+			Dim cmd As OdbcCommand = Nothing
 			If e.StatementType = StatementType.Insert Then
 				' Runs on the adapter's own connection right after the insert, so @@IDENTITY
 				' returns the number the database just assigned to this order.
-				cmd = New OleDbCommand("SELECT @@IDENTITY", Me.OrdersTableAdapter1.Connection)
+				cmd = New OdbcCommand("SELECT @@IDENTITY", Me.OrdersTableAdapter1.Connection)
 				id = Convert.ToInt32(cmd.ExecuteScalar())
 				' Replaces the provisional key with the database-assigned number.
 				e.Row("OrderID") = id

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports System.Data.Odbc
 
 ''' <summary>
 ''' Loads and saves products together with their category and supplier link rows.
@@ -145,14 +145,14 @@ Public Class ProductsDataProvider
     ''' After each insert that succeeds, the new key is read back and written into the row, so
     ''' later saves refer to the database ID.
     ''' </summary>
-    Protected Overrides Sub OnRowUpdated(ByVal e As System.Data.OleDb.OleDbRowUpdatedEventArgs)
+    Protected Overrides Sub OnRowUpdated(ByVal e As System.Data.Odbc.OdbcRowUpdatedEventArgs)
         If e.Status <> UpdateStatus.ErrorsOccurred Then
             Dim identityValue As Int32 = 0
-            Dim selectIdentity As OleDbCommand = Nothing
+            Dim selectIdentity As OdbcCommand = Nothing
             If e.StatementType = StatementType.Insert Then
                 ' @@IDENTITY is scoped to a connection, so it has to run on the adapter's own
                 ' connection.
-                selectIdentity = New OleDbCommand("SELECT @@IDENTITY", ProductsTableAdapter1.Connection)
+                selectIdentity = New OdbcCommand("SELECT @@IDENTITY", ProductsTableAdapter1.Connection)
                 identityValue = Convert.ToInt32(selectIdentity.ExecuteScalar())
                 e.Row("ProductID") = identityValue
                 selectIdentity.Dispose()
