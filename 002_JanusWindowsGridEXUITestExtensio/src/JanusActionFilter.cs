@@ -166,8 +166,8 @@ namespace Janus.Windows.GridEX.UITestExtension
                             if (Utilities.IsCellFocusedInGrid(cell.TableOwner, cell))
                             {
                                 Playback.Wait(150);
-                                SetValueAction action2 = new SetValueAction(cell, cell.Value);
-                                actionStack.Push(action2);
+                                SetValueAction enterAction = new SetValueAction(cell, cell.Value);
+                                actionStack.Push(enterAction);
                             }
                             else
                             {
