@@ -2,16 +2,11 @@ Namespace My
 
     ''' <summary>
     ''' Application settings. NorthwindConnectionString points at the local MariaDB set up by
-    ''' db/start-db.sh; the NORTHWIND_CONNECTION environment variable, when set, replaces it.
+    ''' db/start-db.sh.
     ''' </summary>
     Friend NotInheritable Class MySettings
         Private Shared ReadOnly sDefault As New MySettings()
         Private mConnectionString As String = "Driver={MariaDB Unicode};Server=localhost;Database=northwind;User=northwind;Password=northwind;Option=3;"
-
-        Private Sub New()
-            Dim fromEnvironment As String = Environment.GetEnvironmentVariable("NORTHWIND_CONNECTION")
-            If Not String.IsNullOrEmpty(fromEnvironment) Then mConnectionString = fromEnvironment
-        End Sub
 
         Public Shared ReadOnly Property [Default]() As MySettings
             Get
