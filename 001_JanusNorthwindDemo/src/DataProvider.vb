@@ -9,6 +9,7 @@ Public MustInherit Class DataProvider
     Private ReadOnly mDataSet As New NorthwindData()
     Private mDataAdapter As OdbcDataAdapter
     Protected mDataLoaded As Boolean
+    Private mLastError As String
 
     Public ReadOnly Property DataSet() As NorthwindData
         Get
@@ -25,6 +26,13 @@ Public MustInherit Class DataProvider
             mDataAdapter = value
             If value IsNot Nothing Then AddHandler value.RowUpdated, AddressOf Adapter_RowUpdated
         End Set
+    End Property
+
+    ' The message of the last failed fill or save.
+    Public ReadOnly Property LastError() As String
+        Get
+            Return mLastError
+        End Get
     End Property
 
     Public Function Fill() As Boolean
@@ -47,6 +55,7 @@ Public MustInherit Class DataProvider
             Return work()
         Catch ex As Exception
             Trace.WriteLine(ex.ToString())
+            mLastError = ex.Message
             Return False
         End Try
     End Function

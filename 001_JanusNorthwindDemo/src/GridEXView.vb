@@ -145,7 +145,19 @@ Public Class GridEXView
     End Property
 
     Public Overrides Sub Delete()
+        Dim rows As New List(Of DataRow)
+        For Each item As GridEXSelectedItem In GridEX.SelectedItems
+            If item.RowType = RowType.Record Then rows.Add(CType(item.GetRow().DataRow, DataRowView).Row)
+        Next
         GridEX.Delete()
+        ' The deletes are saved at once; the records the database keeps come back and the user is told why.
+        If Not Me.DataProvider.Update() Then
+            For Each row As DataRow In rows
+                If row.RowState = DataRowState.Deleted Then row.RejectChanges()
+            Next
+            GridEX.Refetch()
+            DataForm.ShowMessage(Me.DataProvider.LastError)
+        End If
     End Sub
 
     Public Overrides ReadOnly Property ControlCommandManager() As Janus.Windows.UI.CommandBars.UICommandManager

@@ -13,6 +13,8 @@ Partial Class ProductDataForm
     Friend WithEvents UiTabPage1 As Janus.Windows.UI.Tab.UITabPage
     Friend WithEvents jsgProducts As Janus.Windows.GridEX.GridEX
     Friend WithEvents ProductDataControl1 As Janus.NorthwindDemo.ProductDataControl
+    Friend WithEvents lstCategories As System.Windows.Forms.CheckedListBox
+    Friend WithEvents lstSuppliers As System.Windows.Forms.CheckedListBox
 
     Friend WithEvents uiTab1 As Janus.Windows.UI.Tab.UITab
     'Required by the Windows Form Designer
@@ -31,6 +33,8 @@ Partial Class ProductDataForm
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ProductDataForm))
         Me.ImageList1 = New System.Windows.Forms.ImageList(Me.components)
         Me.ProductDataControl1 = New Janus.NorthwindDemo.ProductDataControl()
+        Me.lstCategories = New System.Windows.Forms.CheckedListBox()
+        Me.lstSuppliers = New System.Windows.Forms.CheckedListBox()
         Me.uiTab1 = New Janus.Windows.UI.Tab.UITab()
         Me.UiTabPage1 = New Janus.Windows.UI.Tab.UITabPage()
         Me.tabOrders = New Janus.Windows.UI.Tab.UITabPage()
@@ -91,6 +95,20 @@ Partial Class ProductDataForm
         Me.ProductDataControl1.TabIndex = 0
         Me.ProductDataControl1.UseTabBackground = True
         '
+        'lstCategories
+        '
+        Me.lstCategories.CheckOnClick = True
+        Me.lstCategories.Dock = System.Windows.Forms.DockStyle.Right
+        Me.lstCategories.Name = "lstCategories"
+        Me.lstCategories.Size = New System.Drawing.Size(120, 277)
+        '
+        'lstSuppliers
+        '
+        Me.lstSuppliers.CheckOnClick = True
+        Me.lstSuppliers.Dock = System.Windows.Forms.DockStyle.Right
+        Me.lstSuppliers.Name = "lstSuppliers"
+        Me.lstSuppliers.Size = New System.Drawing.Size(160, 277)
+        '
         'uiTab1
         '
         Me.uiTab1.BackColor = System.Drawing.Color.Transparent
@@ -105,6 +123,8 @@ Partial Class ProductDataForm
         'UiTabPage1
         '
         Me.UiTabPage1.Controls.Add(Me.ProductDataControl1)
+        Me.UiTabPage1.Controls.Add(Me.lstCategories)
+        Me.UiTabPage1.Controls.Add(Me.lstSuppliers)
         Me.UiTabPage1.Location = New System.Drawing.Point(1, 21)
         Me.UiTabPage1.Name = "UiTabPage1"
         Me.UiTabPage1.Size = New System.Drawing.Size(552, 277)

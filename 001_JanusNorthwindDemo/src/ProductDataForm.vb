@@ -19,6 +19,10 @@ Public Class ProductDataForm
 
     Protected Overrides Sub StartEdition()
         FillSuppliersAndCategories()
+        Dim suppliersTA As New NorthwindDataTableAdapters.NorthwindTableAdapter("SuppliersList")
+        suppliersTA.Fill(Me.DataSet.SuppliersList)
+        BindLinks(lstCategories, NorthwindApp.NorthwindApplication.GetProductCategoryList(), "CategoryID", "CategoryName", Me.DataSet.Product_Categories, "ProductID")
+        BindLinks(lstSuppliers, Me.DataSet.SuppliersList, "SupplierID", "CompanyName", Me.DataSet.Suppliers_Products, "ProductID")
         ProductDataControl1.DataSource = Me.DataSet
         If (Me.EditMode = DataFormEditMode.AddNew) Then
             Me.Text = "Products - New Product"

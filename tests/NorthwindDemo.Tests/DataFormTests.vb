@@ -1,0 +1,321 @@
+Imports Janus
+Imports Janus.NorthwindDemo
+Imports Janus.Windows.GridEX
+
+' The record forms as a user opens them; each test removes its own rows.
+<Collection("NorthwindApp")>
+Public Class DataFormTests
+    Implements IDisposable
+
+    Private ReadOnly mMessages As New List(Of String)
+
+    Public Sub New()
+        DataForm.ShowMessage = AddressOf mMessages.Add
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each form As DataForm In Application.OpenForms.OfType(Of DataForm)().ToArray()
+            form.Close()
+        Next
+        For Each sql As String In {"DELETE FROM Orders WHERE ShipName = 'Zed'", "DELETE FROM Customers WHERE CustomerID LIKE 'ZZ%'",
+                                   "DELETE FROM Suppliers WHERE CompanyName LIKE 'Zed%'", "DELETE FROM Products WHERE ProductName LIKE 'Zed%'", "DELETE FROM Employees WHERE LastName = 'Zed'"}
+            RunningApp.Query(sql)
+        Next
+    End Sub
+
+    Private Shared Sub Command(app As RunningApp, name As String)
+        ' Mono's PerformClick does not raise the strip's ItemClicked, which a user's click does.
+        Dim strip As ToolStrip = app.Find(Of ToolStrip)("tsCommands")
+        Invoke(strip, "OnItemClicked", New ToolStripItemClickedEventArgs(strip.Items(name)))
+        Application.DoEvents()
+    End Sub
+
+    Shared Sub Invoke(target As Control, method As String, e As EventArgs)
+        target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {e})
+    End Sub
+
+    Shared Function Opened(Of T As DataForm)() As T
+        Return Application.OpenForms.OfType(Of T)().Last()
+    End Function
+
+    Shared Function Field(Of T As Control)(form As Form, name As String) As T
+        Return CType(form.Controls.Find(name, True).First(), T)
+    End Function
+
+    Shared Sub Type(form As Form, name As String, text As String)
+        Dim box = Field(Of Control)(form, name)
+        box.Focus()
+        box.Text = text
+    End Sub
+
+    Shared Sub Choose(form As Form, name As String, text As String)
+        Dim box = Field(Of ComboBox)(form, name)
+        box.Focus()
+        box.SelectedIndex = box.FindStringExact(text)
+    End Sub
+
+    Shared Sub Check(form As Form, list As String, text As String, value As Boolean)
+        Dim box = Field(Of CheckedListBox)(form, list)
+        box.SetItemChecked(box.FindStringExact(text), value)
+    End Sub
+
+    Shared Function Ids(sql As String) As Integer()
+        Return RunningApp.Query(sql).Rows.Cast(Of DataRow)().Select(Function(r) Convert.ToInt32(r(0))).OrderBy(Function(i) i).ToArray()
+    End Function
+
+    Shared Sub Press(form As Form, button As String)
+        ' A click moves the focus to the button first, which commits the field being typed in.
+        Dim target = Field(Of Button)(form, button)
+        target.Focus()
+        target.PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    Shared Function Scalar(sql As String) As Object
+        Return RunningApp.Query(sql).Rows(0)(0)
+    End Function
+
+    Shared Function Product(name As String) As Integer
+        Return Int("SELECT ProductID FROM Products WHERE ProductName = '" & name & "'")
+    End Function
+
+    Private Shared Function Shown(app As RunningApp, column As String, value As Object) As Boolean
+        Return app.Records().Any(Function(r) Object.Equals(r.Cells(column).Value, value))
+    End Function
+
+    Private Shared Sub SelectCustomers(app As RunningApp, ParamArray ids() As String)
+        app.Grid().ClearSelection()
+        For Each record As GridEXRow In app.Records().Where(Function(r) ids.Contains(CStr(r.Cells("CustomerID").Value)))
+            app.Grid().Rows(record.RowIndex).Selected = True
+        Next
+    End Sub
+
+    Shared Function Int(sql As String) As Integer
+        Return Convert.ToInt32(Scalar(sql))
+    End Function
+
+    Private Shared Sub DoubleClick(app As RunningApp, column As String, value As Object)
+        Dim grid As GridEX = app.Grid()
+        Dim record = app.Records().First(Function(r) Object.Equals(r.Cells(column).Value, value))
+        grid.CurrentCell = grid.Rows(record.RowIndex).Cells(0)
+        Dim cell = grid.GetCellDisplayRectangle(0, record.RowIndex, False)
+        Cursor.Position = grid.PointToScreen(New Drawing.Point(cell.X + 5, cell.Y + 5))
+        Invoke(grid, "OnDoubleClick", EventArgs.Empty)
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub Customers_AddFromCommandAndDashboard_EditOnDoubleClick_CancelKeepsAll()
+        Using app As New RunningApp()
+            app.ChooseFolder("Customers")
+            Command(app, "tsbNew")
+            Dim form = Opened(Of CustomerDataForm)()
+            Type(form, "CustomerID", "ZZONE")
+            Type(form, "CompanyName", "Zed One")
+            Press(form, "btnOK")
+            Assert.Equal("Zed One", Scalar("SELECT CompanyName FROM Customers WHERE CustomerID = 'ZZONE'"))
+            Assert.True(Shown(app, "CustomerID", "ZZONE"))
+
+            DoubleClick(app, "CustomerID", "ZZONE")
+            form = Opened(Of CustomerDataForm)()
+            Assert.Equal("Zed One", Field(Of Control)(form, "CompanyName").Text)
+            Type(form, "CompanyName", "Zed Renamed")
+            Press(form, "btnOK")
+            Assert.Equal("Zed Renamed", Scalar("SELECT CompanyName FROM Customers WHERE CustomerID = 'ZZONE'"))
+
+            DoubleClick(app, "CustomerID", "ZZONE")
+            form = Opened(Of CustomerDataForm)()
+            Type(form, "CompanyName", "Not Saved")
+            Press(form, "btnCancel")
+            Assert.False(form.Visible)
+            Assert.Equal("Zed Renamed", Scalar("SELECT CompanyName FROM Customers WHERE CustomerID = 'ZZONE'"))
+
+            app.ChooseFolder("Northwind Contacts")
+            app.All(Of Button)().First(Function(b) b.Text = "New Customer...").PerformClick()
+            form = Opened(Of CustomerDataForm)()
+            Type(form, "CustomerID", "ZZTWO")
+            Type(form, "CompanyName", "Zed Two")
+            Press(form, "btnOK")
+            Assert.Equal("Zed Two", Scalar("SELECT CompanyName FROM Customers WHERE CustomerID = 'ZZTWO'"))
+            Assert.Empty(mMessages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Suppliers_AddWithProducts_TakesTheDatabaseID_AndEditChangesTheProducts()
+        Dim lastID = Int("SELECT MAX(SupplierID) FROM Suppliers")
+        Dim chai = Product("Chai")
+        Dim chang = Product("Chang")
+        Dim syrup = Product("Aniseed Syrup")
+        Using app As New RunningApp()
+            app.ChooseFolder("Suppliers")
+            Command(app, "tsbNew")
+            Dim form = Opened(Of SupplierDataForm)()
+            Type(form, "CompanyName", "Zed Supply")
+            Check(form, "lstProducts", "Chai", True)
+            Check(form, "lstProducts", "Chang", True)
+            Press(form, "btnOK")
+            Dim id = Int("SELECT SupplierID FROM Suppliers WHERE CompanyName = 'Zed Supply'")
+            Assert.True(id > lastID)
+            Assert.Equal({chai, chang}, Ids("SELECT ProductID FROM Suppliers_Products WHERE SupplierID = " & id))
+            Assert.True(Shown(app, "SupplierID", id))
+
+            DoubleClick(app, "SupplierID", id)
+            form = Opened(Of SupplierDataForm)()
+            Type(form, "City", "Zedville")
+            Check(form, "lstProducts", "Chang", False)
+            Check(form, "lstProducts", "Aniseed Syrup", True)
+            Press(form, "btnOK")
+            Assert.Equal("Zedville", Scalar("SELECT City FROM Suppliers WHERE SupplierID = " & id))
+            Assert.Equal({chai, syrup}.OrderBy(Function(i) i), Ids("SELECT ProductID FROM Suppliers_Products WHERE SupplierID = " & id))
+            Assert.Empty(mMessages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Employees_AddAndEdit_ReportsToChosenFromTheEmployeeList()
+        Using app As New RunningApp()
+            app.ChooseFolder("Employees")
+            Command(app, "tsbNew")
+            Dim form = Opened(Of EmployeeDataForm)()
+            Type(form, "FirstName", "Zoe")
+            Type(form, "LastName", "Zed")
+            Choose(form, "ReportsTo", "Andrew Fuller")
+            Press(form, "btnOK")
+            Dim id = Int("SELECT EmployeeID FROM Employees WHERE LastName = 'Zed'")
+            Assert.Equal(1, Int("SELECT ReportsTo FROM Employees WHERE EmployeeID = " & id))
+
+            DoubleClick(app, "EmployeeID", id)
+            form = Opened(Of EmployeeDataForm)()
+            Assert.Equal("Andrew Fuller", Field(Of Control)(form, "ReportsTo").Text)
+            Choose(form, "ReportsTo", "Nancy Davolio")
+            Type(form, "Title", "Tester")
+            Press(form, "btnOK")
+            Assert.Equal("2 Tester", Scalar("SELECT CONCAT(ReportsTo, ' ', Title) FROM Employees WHERE EmployeeID = " & id))
+            Assert.Empty(mMessages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Products_AddWithCategoriesAndSuppliers_Edit_AndProductsOrderedListsTheLines()
+        Dim lastID = Int("SELECT MAX(ProductID) FROM Products")
+        Using app As New RunningApp()
+            app.ChooseFolder("Products")
+            Command(app, "tsbNew")
+            Dim form = Opened(Of ProductDataForm)()
+            Type(form, "ProductName", "Zed Cola")
+            Type(form, "UnitPrice", "2.5")
+            Check(form, "lstCategories", "Beverages", True)
+            Check(form, "lstSuppliers", "Exotic Liquids", True)
+            Press(form, "btnOK")
+            Dim id = Product("Zed Cola")
+            Assert.True(id > lastID)
+            Assert.Equal("Beverages", Scalar("SELECT CategoryName FROM Product_Categories JOIN Categories USING (CategoryID) WHERE ProductID = " & id))
+            Assert.Equal("Exotic Liquids", Scalar("SELECT CompanyName FROM Suppliers_Products JOIN Suppliers USING (SupplierID) WHERE ProductID = " & id))
+
+            DoubleClick(app, "ProductID", id)
+            form = Opened(Of ProductDataForm)()
+            Type(form, "ProductName", "Zed Cola Light")
+            Check(form, "lstCategories", "Beverages", False)
+            Check(form, "lstCategories", "Confections", True)
+            Press(form, "btnOK")
+            Assert.Equal("Zed Cola Light", Scalar("SELECT ProductName FROM Products WHERE ProductID = " & id))
+            Assert.Equal("Confections", Scalar("SELECT CategoryName FROM Product_Categories JOIN Categories USING (CategoryID) WHERE ProductID = " & id))
+
+            DoubleClick(app, "ProductName", "Chai")
+            form = Opened(Of ProductDataForm)()
+            Field(Of TabControl)(form, "uiTab1").SelectedIndex = 1
+            Dim ordered = Field(Of GridEX)(form, "jsgProducts")
+            Assert.Equal(Int("SELECT COUNT(*) FROM `Order Details` WHERE ProductID = " & Product("Chai")), ordered.RecordCount)
+            Assert.True(ordered.RecordCount > 0)
+            Assert.Empty(mMessages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Orders_AddWithLines_TakesTheDatabaseID_AndEditChangesTheLines()
+        Dim lastID = Int("SELECT MAX(OrderID) FROM Orders")
+        Dim chai = Product("Chai")
+        Dim chang = Product("Chang")
+        Using app As New RunningApp()
+            app.ChooseFolder("Orders")
+            Command(app, "tsbNew")
+            Dim form = Opened(Of OrderDataForm)()
+            Choose(form, "EmployeeID", "Nancy Davolio")
+            Type(form, "ShipName", "Zed")
+            Dim lines = Field(Of DataGridView)(form, "gridLines")
+            AddLine(lines, chai, 77)
+            AddLine(lines, chang, 78)
+            Press(form, "btnOK")
+            Dim id = Int("SELECT OrderID FROM Orders WHERE ShipName = 'Zed'")
+            Assert.True(id > lastID)
+            Assert.Equal(2, Int("SELECT EmployeeID FROM Orders WHERE OrderID = " & id))
+            Assert.Equal({77, 78}, Ids("SELECT Quantity FROM `Order Details` WHERE OrderID = " & id))
+
+            DoubleClick(app, "OrderID", id)
+            form = Opened(Of OrderDataForm)()
+            lines = Field(Of DataGridView)(form, "gridLines")
+            Assert.Equal(3, lines.Rows.Count) ' with the row for a new line
+            lines.Focus()
+            CType(lines.Rows(1).DataBoundItem, DataRowView).Delete()
+            lines.CurrentCell = lines.Rows(0).Cells(2)
+            CType(lines.Rows(0).DataBoundItem, DataRowView)("Quantity") = 79
+            Press(form, "btnOK")
+            Assert.Equal({79}, Ids("SELECT Quantity FROM `Order Details` WHERE OrderID = " & id))
+            Assert.Empty(mMessages)
+        End Using
+    End Sub
+
+    Shared Sub AddLine(lines As DataGridView, product As Integer, quantity As Integer)
+        Dim line As DataRow = CType(lines.DataSource, DataTable).NewRow()
+        line("ProductID") = product
+        line("Quantity") = quantity
+        line.Table.Rows.Add(line)
+    End Sub
+
+    <Fact>
+    Public Sub Delete_SavesTheDeletes_AndAReferencedRecordStaysWithAMessage()
+        RunningApp.Query("INSERT INTO Customers (CustomerID, CompanyName) VALUES ('ZZDA', 'Zed A'), ('ZZDB', 'Zed B'), ('ZZDC', 'Zed C')")
+        Dim used As String = CStr(Scalar("SELECT MIN(CustomerID) FROM Orders"))
+        Using app As New RunningApp()
+            app.ChooseFolder("Customers")
+            app.ChooseView("Directory")
+            SelectCustomers(app, "ZZDA", "ZZDB")
+            Command(app, "tsbDelete")
+            Assert.Equal(0, Int("SELECT COUNT(*) FROM Customers WHERE CustomerID IN ('ZZDA', 'ZZDB')"))
+            Assert.False(Shown(app, "CustomerID", "ZZDA") OrElse Shown(app, "CustomerID", "ZZDB"))
+            Assert.Empty(mMessages)
+
+            DoubleClick(app, "CustomerID", "ZZDC")
+            Press(Opened(Of CustomerDataForm)(), "btnDelete")
+            Assert.Equal(0, Int("SELECT COUNT(*) FROM Customers WHERE CustomerID = 'ZZDC'"))
+            Assert.False(Shown(app, "CustomerID", "ZZDC"))
+
+            SelectCustomers(app, used)
+            Command(app, "tsbDelete")
+            Assert.Contains("foreign key", Assert.Single(mMessages))
+            Assert.Equal(1, Int("SELECT COUNT(*) FROM Customers WHERE CustomerID = '" & used & "'"))
+            Assert.True(Shown(app, "CustomerID", used))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RequiredField_LeftEmpty_IsRefusedWithAMessage_AndTheFormKeepsTheEdits()
+        Using app As New RunningApp()
+            app.ChooseFolder("Customers")
+            Command(app, "tsbNew")
+            Dim form = Opened(Of CustomerDataForm)()
+            Press(form, "btnOK")
+            Assert.Contains("CustomerID", Assert.Single(mMessages))
+            Type(form, "CustomerID", "ZZREQ")
+            Type(form, "ContactName", "Zed")
+            Press(form, "btnOK")
+            Assert.Contains("CompanyName", mMessages(1))
+            Assert.True(form.Visible)
+            Assert.Equal(0, Int("SELECT COUNT(*) FROM Customers WHERE CustomerID = 'ZZREQ'"))
+            Type(form, "CompanyName", "Zed Required")
+            Press(form, "btnOK")
+            Assert.Equal("Zed", Scalar("SELECT ContactName FROM Customers WHERE CustomerID = 'ZZREQ'"))
+        End Using
+    End Sub
+End Class
