@@ -32,7 +32,8 @@ public partial class GridEX : DataGridView, ISupportInitialize
     private readonly HashSet<string> collapsedGroups = new HashSet<string>();
     private JBorderStyle borderStyle = JBorderStyle.Sunken;
     private JSelectionMode selectionMode;
-    private JGridLines gridLines = JGridLines.Both;
+    private JGridLines gridLines = JGridLines.Both, baseLines = JGridLines.Both;
+    private Font baseFont;
     private Form fieldChooser;
     internal string ValueMember, DisplayMember;
 
@@ -119,6 +120,7 @@ public partial class GridEX : DataGridView, ISupportInitialize
         set
         {
             gridLines = value;
+            if (suspend == 0) baseLines = value;
             CellBorderStyle = value == JGridLines.Both ? DataGridViewCellBorderStyle.Single
                 : value == JGridLines.Vertical ? DataGridViewCellBorderStyle.SingleVertical
                 : value == JGridLines.Horizontal ? DataGridViewCellBorderStyle.SingleHorizontal : DataGridViewCellBorderStyle.None;
@@ -133,6 +135,12 @@ public partial class GridEX : DataGridView, ISupportInitialize
             if (suspend == 0) baseView = value;
             if (view != value) { view = value; ApplyHeaderHeight(); StateChanged(); }
         }
+    }
+
+    public override Font Font
+    {
+        get { return base.Font; }
+        set { if (suspend == 0) baseFont = value; base.Font = value; }
     }
 
     public bool GroupByBoxVisible
@@ -228,6 +236,8 @@ public partial class GridEX : DataGridView, ISupportInitialize
             collapsedGroups.Clear();
             View = baseView;
             GroupByBoxVisible = baseGroupBox;
+            GridLines = baseLines;
+            Font = baseFont;
             if (layout != null) LayoutText.Apply(this, rootTable, layout.Chain());
         }
         finally { suspend--; }
@@ -540,6 +550,18 @@ public partial class GridEX : DataGridView, ISupportInitialize
             return;
         }
         var cols = Shown(row.Table);
+        if (row.RowType == RowType.Record)
+        {
+            var st = dr.DefaultCellStyle;
+            st.ForeColor = st.BackColor = Color.Empty;
+            st.Font = null;
+            foreach (var f in row.Table.FormatConditions.Where(f => f.Matches((DataRowView)row.DataRow)))
+            {
+                if (!f.FormatStyle.ForeColor.IsEmpty) st.ForeColor = f.FormatStyle.ForeColor;
+                if (!f.FormatStyle.BackColor.IsEmpty) st.BackColor = f.FormatStyle.BackColor;
+                if (f.FormatStyle.FontBold == TriState.True) st.Font = new Font(Font, FontStyle.Bold);
+            }
+        }
         if (view == JView.CardView)
         {
             var lines = cols.Select(c => c.Caption + ": " + c.DisplayText(row.GetValue(c))).ToList();

@@ -10,6 +10,7 @@ namespace Janus.Windows.GridEX
     public enum CardViewGridlines { None, Horizontal, Vertical, Both }
     public enum CellLayoutMode { UseColumnSets, FixedCells }
     public enum CellToolTip { NoToolTip, Show, TruncatedText }
+    public enum ConditionOperator { Equal, NotEqual, GreaterThan, LessThan, Contains, BeginsWith }
     public enum ColumnType { Text, CheckBox, Image, ImageAndText }
     public enum EditType { NoEdit, TextBox, Combo, DropDownList, CustomValueList, DropDown }
     public enum FocusStyle { None, Dotted, Solid }

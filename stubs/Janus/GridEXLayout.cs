@@ -6,6 +6,10 @@
 //   View=TableView | CardView     GroupByBoxVisible=True|False   CellLayoutMode=UseColumnSets|FixedCells
 //       (View and GroupByBoxVisible, when no line names them, fall back to the grid's own setting)
 //   Filter=Country = 'Germany'    row filter (DataView.RowFilter syntax) of the current table
+//   GridLines=Both   Font=Tahoma, 8.25pt     grid lines and font (when no line names them, the grid's own)
+//   FilterCondition=Country; Operator=Equal; Value=Germany     a condition that hides the rows not matching it
+//   FormatCondition=Country; Operator=Equal; Value=Germany; ForeColor=Red; BackColor=#FFFFC0; Bold=True
+//       rows matching it get its colours; the first such line of a string replaces the earlier ones
 //   Column=Country; Caption=Country; Width=90; Visible=False; DataMember=Country; Format=d;
 //          TextAlignment=Far; ColumnType=ImageAndText; EditType=DropDownList; HasValueList=True; DropDown=Customers
 //       Columns of the current table, in display order. Only Key is required. DataMember defaults to Key;
@@ -182,6 +186,20 @@ internal static class LayoutText
                     case "groupbyboxvisible": grid.GroupByBoxVisible = Bool(first); break;
                     case "celllayoutmode": t.CellLayoutMode = Enum(first, CellLayoutMode.UseColumnSets); break;
                     case "filter": t.RowFilter = first; break;
+                    case "gridlines": grid.GridLines = Enum(first, GridLines.Both); break;
+                    case "font": grid.Font = (System.Drawing.Font)FontText.ConvertFromInvariantString(first); break;
+                    case "filtercondition":
+                        t.FilterCondition = t.Columns[first] == null ? null : new GridEXFilterCondition(t.Columns[first], Enum(Get(a, "Operator"), ConditionOperator.Equal), Get(a, "Value"));
+                        break;
+                    case "formatcondition":
+                        if (restarted.Add(t.FormatConditions)) t.FormatConditions.Clear();
+                        if (t.Columns[first] == null) break;
+                        var fc = new GridEXFormatCondition(t.Columns[first], Enum(Get(a, "Operator"), ConditionOperator.Equal), Get(a, "Value"));
+                        fc.FormatStyle.ForeColor = System.Drawing.ColorTranslator.FromHtml(Get(a, "ForeColor") ?? "");
+                        fc.FormatStyle.BackColor = System.Drawing.ColorTranslator.FromHtml(Get(a, "BackColor") ?? "");
+                        fc.FormatStyle.FontBold = Bool(Get(a, "Bold")) ? TriState.True : TriState.Empty;
+                        t.FormatConditions.Add(fc);
+                        break;
                     case "table":
                         GridEXTable child = t.Children.Find(x => x.Key == first);
                         if (child == null) { child = new GridEXTable(grid, t) { Key = first }; t.Children.Add(child); }
@@ -223,6 +241,8 @@ internal static class LayoutText
         }
     }
 
+    private static readonly TypeConverter FontText = TypeDescriptor.GetConverter(typeof(System.Drawing.Font));
+
     private static string Get(Dictionary<string, string> a, string k)
     {
         string v;
@@ -255,7 +275,8 @@ internal static class LayoutText
         GridEXTable root = grid.RootTable;
         if (root.DataMember != null) sb.Append($"DataMember={root.DataMember}\n");
         if (root.Key != null) sb.Append($"Key={root.Key}\n");
-        sb.Append($"View={grid.View}\nGroupByBoxVisible={grid.GroupByBoxVisible}\n");
+        sb.Append($"View={grid.View}\nGroupByBoxVisible={grid.GroupByBoxVisible}\nGridLines={grid.GridLines}\n");
+        sb.Append($"Font={FontText.ConvertToInvariantString(grid.Font)}\n");
         WriteTable(sb, root);
         foreach (GridEX dd in grid.DropDowns.Items)
             sb.Append($"DropDown={dd.Name}; ValueMember={dd.ValueMember}; DisplayMember={dd.DisplayMember}\n");
@@ -286,6 +307,11 @@ internal static class LayoutText
                 sb.Append($"ValueListItem={c.Key}; Value={Convert.ToString(i.Value, CultureInfo.InvariantCulture)}; Text={i.Text}\n");
         sb.Append("Group=\n");
         foreach (GridEXGroup g in t.Groups) sb.Append($"Group={g.Column.Key}; SortOrder={g.SortOrder}; Interval={g.Interval}\n");
+        GridEXFilterCondition f = t.FilterCondition;
+        sb.Append("FilterCondition=" + (f == null ? "" : $"{f.Column.Key}; Operator={f.ConditionOperator}; Value={Convert.ToString(f.Value1, CultureInfo.InvariantCulture)}") + "\nFormatCondition=\n");
+        foreach (GridEXFormatCondition c in t.FormatConditions)
+            sb.Append($"FormatCondition={c.Column.Key}; Operator={c.ConditionOperator}; Value={Convert.ToString(c.Value1, CultureInfo.InvariantCulture)}; " +
+                $"ForeColor={System.Drawing.ColorTranslator.ToHtml(c.FormatStyle.ForeColor)}; BackColor={System.Drawing.ColorTranslator.ToHtml(c.FormatStyle.BackColor)}; Bold={c.FormatStyle.FontBold == TriState.True}\n");
         sb.Append("SortKey=\n");
         foreach (GridEXSortKey k in t.SortKeys) sb.Append($"SortKey={k.Column.Key}; SortOrder={k.SortOrder}\n");
         foreach (GridEXTable c in t.ChildTables)

@@ -1,5 +1,5 @@
 // Stand-in for the Janus.Windows.GridEX types GridEXTable, GridEXColumn, GridEXGroup, GridEXSortKey, GridEXRow,
-// GridEXSelectedItem and their helper types (collections, value list, cell, format styles); it is not them.
+// GridEXSelectedItem, GridEXFilterCondition, GridEXFormatCondition and their helper types (collections, value list, cell, format styles); it is not them.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -23,6 +23,7 @@ public class GridEXTable
         Columns = new GridEXColumnCollection(this);
         Groups = new GridEXOrderKeyCollection<GridEXGroup>(this);
         SortKeys = new GridEXOrderKeyCollection<GridEXSortKey>(this);
+        FormatConditions = new GridEXFormatConditionCollection(this);
     }
 
     public string Key { get; set; }
@@ -35,6 +36,9 @@ public class GridEXTable
     public IReadOnlyList<GridEXTable> ChildTables => Children;
     internal readonly List<GridEXTable> Children = new List<GridEXTable>();
     internal string RowFilter;
+    private GridEXFilterCondition filterCondition;
+    public GridEXFilterCondition FilterCondition { get { return filterCondition; } set { filterCondition = value; Changed(); } }
+    public GridEXFormatConditionCollection FormatConditions { get; private set; }
 
     internal void Changed() { if (Grid != null) Grid.StateChanged(); }
 
@@ -54,6 +58,7 @@ public class GridEXTable
     internal List<DataRowView> Order(IEnumerable<DataRowView> rows)
     {
         IOrderedEnumerable<DataRowView> q = null;
+        if (filterCondition != null) rows = rows.Where(filterCondition.Matches);
         var keys = Groups.Select(g => Tuple.Create(g.Column, g.SortOrder, g.Interval))
             .Concat(SortKeys.Select(k => Tuple.Create(k.Column, k.SortOrder, GroupInterval.Value))).ToList();
         foreach (var k in keys)
@@ -120,6 +125,13 @@ public class GridEXColumn
     public GridEXValueList ValueList { get; private set; }
     internal string DropDown;
     internal int Order;
+
+    // Place among the table's columns (visible and hidden) in display order.
+    public int Position
+    {
+        get { return Table == null ? 0 : Table.Columns.InOrder().IndexOf(this); }
+        set { if (Table != null) Table.Columns.Move(this, value); }
+    }
 
     public bool Visible { get { return visible; } set { if (visible != value) { visible = value; Changed(); } } }
     public TextAlignment TextAlignment { get { return alignment; } set { alignment = value; Changed(); } }
@@ -245,6 +257,15 @@ public class GridEXColumnCollection : IEnumerable<GridEXColumn>
     internal void RestartOrder() { foreach (var c in items) { c.Visible = false; c.Order += 100000; } next = 0; }
     internal void MoveToOrderEnd(GridEXColumn c) { c.Order = next++; }
 
+    internal void Move(GridEXColumn c, int position)
+    {
+        var l = InOrder();
+        l.Remove(c);
+        l.Insert(Math.Max(0, Math.Min(position, l.Count)), c);
+        for (next = 0; next < l.Count; next++) l[next].Order = next;
+        table.Changed();
+    }
+
     // Columns in display order (visible and hidden).
     internal List<GridEXColumn> InOrder() { return items.OrderBy(c => c.Order).ToList(); }
     internal List<GridEXColumn> VisibleInOrder() { return items.Where(c => c.Visible).OrderBy(c => c.Order).ToList(); }
@@ -288,6 +309,54 @@ public class GridEXOrderKeyCollection<T> : IEnumerable<T> where T : GridEXOrderK
     public void Clear() { items.Clear(); table.Changed(); }
     public IEnumerator<T> GetEnumerator() { return items.GetEnumerator(); }
     IEnumerator IEnumerable.GetEnumerator() { return items.GetEnumerator(); }
+}
+
+// A rule "column operator value": text operators compare the shown text, the others the value
+// (converted to the column's data type when it converts, else the shown text).
+public class GridEXFilterCondition
+{
+    public GridEXFilterCondition(GridEXColumn column, ConditionOperator conditionOperator, object value1)
+    {
+        Column = column; ConditionOperator = conditionOperator; Value1 = value1;
+    }
+
+    public GridEXColumn Column { get; set; }
+    public ConditionOperator ConditionOperator { get; set; }
+    public object Value1 { get; set; }
+
+    internal bool Matches(DataRowView r)
+    {
+        object v = Column.RawValue(r), typed = null;
+        string text = Column.DisplayText(v), want = Convert.ToString(Value1, CultureInfo.CurrentCulture) ?? "";
+        if (ConditionOperator == ConditionOperator.Contains) return text.IndexOf(want, StringComparison.CurrentCultureIgnoreCase) >= 0;
+        if (ConditionOperator == ConditionOperator.BeginsWith) return text.StartsWith(want, StringComparison.CurrentCultureIgnoreCase);
+        try { if (v != null && !(v is string)) typed = Convert.ChangeType(Value1, v.GetType(), CultureInfo.CurrentCulture); }
+        catch (Exception) { }
+        int c = typed != null ? ValueComparer.Instance.Compare(v, typed) : string.Compare(text, want, StringComparison.CurrentCultureIgnoreCase);
+        switch (ConditionOperator)
+        {
+            case ConditionOperator.NotEqual: return c != 0;
+            case ConditionOperator.GreaterThan: return c > 0;
+            case ConditionOperator.LessThan: return c < 0;
+            default: return c == 0;
+        }
+    }
+}
+
+// Rows matching the condition are shown in its format style.
+public class GridEXFormatCondition : GridEXFilterCondition
+{
+    public GridEXFormatCondition(GridEXColumn column, ConditionOperator conditionOperator, object value1) : base(column, conditionOperator, value1) { }
+    public GridEXFormatStyle FormatStyle { get; } = new GridEXFormatStyle();
+}
+
+public class GridEXFormatConditionCollection : System.Collections.ObjectModel.Collection<GridEXFormatCondition>
+{
+    private readonly GridEXTable table;
+    internal GridEXFormatConditionCollection(GridEXTable table) { this.table = table; }
+    protected override void InsertItem(int index, GridEXFormatCondition item) { base.InsertItem(index, item); table.Changed(); }
+    protected override void RemoveItem(int index) { base.RemoveItem(index); table.Changed(); }
+    protected override void ClearItems() { base.ClearItems(); table.Changed(); }
 }
 
 public class GridEXValueListItem
