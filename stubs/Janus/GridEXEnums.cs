@@ -1,5 +1,5 @@
 // Stand-in for the Janus.Windows.GridEX enums and event args (AlphaMode ... WashMode, RowLoadEventArgs);
-// it is not them. Also the marker type of Janus.Windows.GridEX.EditControls.
+// it is not them.
 using System;
 
 namespace Janus.Windows.GridEX
@@ -36,10 +36,4 @@ namespace Janus.Windows.GridEX
         public RowLoadEventArgs(GridEXRow row) { Row = row; }
         public GridEXRow Row { get; private set; }
     }
-}
-
-namespace Janus.Windows.GridEX.EditControls
-{
-    // Only imported by the calling code; this marker keeps the namespace in existence.
-    public static class GridEXEditControlsInfo { }
 }
