@@ -1,0 +1,67 @@
+''' <summary>Asks whether an action on a recurring appointment is for this occurrence or for the series.</summary>
+Public Class RecurrenceOptionDialog
+    Inherits System.Windows.Forms.Form
+
+    Friend lblMessage As Label
+    Friend rbOccurrence As RadioButton
+    Friend rbSeries As RadioButton
+    Friend btnOK As Button
+    Friend btnCancel As Button
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub InitializeComponent()
+        Me.lblMessage = New Label()
+        Me.rbOccurrence = New RadioButton()
+        Me.rbSeries = New RadioButton()
+        Me.btnOK = New Button()
+        Me.btnCancel = New Button()
+        Me.SuspendLayout()
+        Me.lblMessage.Location = New Point(12, 12)
+        Me.lblMessage.Name = "lblMessage"
+        Me.lblMessage.Size = New Size(300, 44)
+        Me.rbOccurrence.Checked = True
+        Me.rbOccurrence.Location = New Point(30, 60)
+        Me.rbOccurrence.Name = "rbOccurrence"
+        Me.rbOccurrence.Size = New Size(250, 22)
+        Me.rbSeries.Location = New Point(30, 84)
+        Me.rbSeries.Name = "rbSeries"
+        Me.rbSeries.Size = New Size(250, 22)
+        Me.btnOK.DialogResult = DialogResult.OK
+        Me.btnOK.Location = New Point(156, 118)
+        Me.btnOK.Name = "btnOK"
+        Me.btnOK.Text = "OK"
+        Me.btnCancel.DialogResult = DialogResult.Cancel
+        Me.btnCancel.Location = New Point(237, 118)
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Text = "Cancel"
+        Me.AcceptButton = Me.btnOK
+        Me.CancelButton = Me.btnCancel
+        Me.ClientSize = New Size(324, 153)
+        Me.Controls.AddRange(New Control() {Me.lblMessage, Me.rbOccurrence, Me.rbSeries, Me.btnOK, Me.btnCancel})
+        Me.FormBorderStyle = FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = FormStartPosition.CenterParent
+        Me.ResumeLayout(False)
+    End Sub
+
+    Public ReadOnly Property ApplyToTheSeries() As Boolean
+        Get
+            Return Me.rbSeries.Checked
+        End Get
+    End Property
+
+    ''' <summary>Shows the choice for the appointment with this subject; deleting words it for a deletion.</summary>
+    Public Function ShowRecurrenceOptionDialog(ByVal text As String, ByVal deleting As Boolean) As DialogResult
+        Dim action As String = If(deleting, "Delete", "Open")
+        Me.Text = If(deleting, "Confirm Delete", "Open Recurring Item")
+        Me.lblMessage.Text = """" & text & """ is a recurring appointment. Do you want to " & action.ToLower() & " only this occurrence or the series?"
+        Me.rbOccurrence.Text = action & " this occurrence"
+        Me.rbSeries.Text = action & " the series"
+        Return Me.ShowDialog()
+    End Function
+End Class
