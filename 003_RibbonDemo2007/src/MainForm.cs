@@ -592,6 +592,7 @@ namespace RibbonDemo2007
                 cmdFontBold.Checked = richTextBox1.SelectionFont.Bold;
                 cmdFontItalic.Checked = richTextBox1.SelectionFont.Italic;
                 cmdFontUnderline.Checked = richTextBox1.SelectionFont.Underline;
+                cmdFontStrikeout.Checked = richTextBox1.SelectionFont.Strikeout;
             }
             else
             {

@@ -141,14 +141,17 @@ namespace RibbonDemo2007.Tests
             FontSize.SelectedIndex = FontSize.Items.IndexOf(14F);
             Assert.Equal(14F, Doc.SelectionFont.SizeInPoints);
             Click("cmdFontBold");
+            Click("cmdFontStrikeout");
 
             Select(8, 0);
             Assert.Equal(form.Font.FontFamily.Name, FontName.Text);
             Assert.False(Checked("cmdFontBold"));
+            Assert.False(Checked("cmdFontStrikeout"));
             Select(1, 0);
             Assert.Equal("DejaVu Serif", FontName.Text);
             Assert.Equal("14", FontSize.Text);
             Assert.True(Checked("cmdFontBold"));
+            Assert.True(Checked("cmdFontStrikeout"));
             Select(0, 11);
             Assert.Equal("", FontName.Text);
             Assert.Equal("", FontSize.Text);
