@@ -48,14 +48,7 @@ Public Class AppointmentsForm
         Me.SuspendLayout()
         Dim editors() As Control = {Me.txtSubject, Me.dtpStart, Me.dtpEnd, Me.cboOwner, Me.cboCategory, Me.cboRecurrence}
         For i As Integer = 0 To 5
-            Dim lbl As New Label()
-            lbl.AutoSize = True
-            lbl.Location = New Point(12, 15 + i * 28)
-            lbl.Text = captions(i)
-            editors(i).Location = New Point(90, 12 + i * 28)
-            editors(i).Size = New Size(200, 21)
-            Me.Controls.Add(lbl)
-            Me.Controls.Add(editors(i))
+            AddField(Me, captions(i), editors(i), 12 + i * 28, New Size(200, 21))
         Next
         Me.txtSubject.Name = "txtSubject"
         Me.txtSubject.Size = New Size(380, 20)

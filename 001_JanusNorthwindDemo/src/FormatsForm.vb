@@ -13,11 +13,9 @@ Public Class FormatsForm
     Friend WithEvents cboField As ComboBox
     Friend cboOperator As ComboBox
     Friend cboValue As ComboBox
-    Friend WithEvents btnColor As Button
+    Friend btnColor As Button
     Friend WithEvents btnAdd As Button
     Friend WithEvents btnRemove As Button
-    Friend btnOK As Button
-    Friend btnCancel As Button
 
     Public Sub New()
         InitializeComponent()
@@ -31,8 +29,6 @@ Public Class FormatsForm
         Me.btnColor = New Button()
         Me.btnAdd = New Button()
         Me.btnRemove = New Button()
-        Me.btnOK = New Button()
-        Me.btnCancel = New Button()
         Me.SuspendLayout()
         Me.lstRules.IntegralHeight = False
         Me.lstRules.Location = New Point(12, 12)
@@ -57,29 +53,16 @@ Public Class FormatsForm
         Me.btnColor.Size = New Size(110, 23)
         Me.btnColor.Text = "Colour..."
         Me.btnColor.UseVisualStyleBackColor = False
+        AddHandler Me.btnColor.Click, AddressOf PickColor
         Me.btnAdd.Location = New Point(236, 172)
         Me.btnAdd.Name = "btnAdd"
         Me.btnAdd.Text = "Add"
         Me.btnRemove.Location = New Point(317, 172)
         Me.btnRemove.Name = "btnRemove"
         Me.btnRemove.Text = "Remove"
-        Me.btnOK.DialogResult = DialogResult.OK
-        Me.btnOK.Location = New Point(236, 214)
-        Me.btnOK.Name = "btnOK"
-        Me.btnOK.Text = "OK"
-        Me.btnCancel.DialogResult = DialogResult.Cancel
-        Me.btnCancel.Location = New Point(317, 214)
-        Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Text = "Cancel"
-        Me.AcceptButton = Me.btnOK
-        Me.CancelButton = Me.btnCancel
+        Me.Controls.AddRange(New Control() {Me.lstRules, Me.cboField, Me.cboOperator, Me.cboValue, Me.btnColor, Me.btnAdd, Me.btnRemove})
+        AddButtons(Me, 236, 214, True)
         Me.ClientSize = New Size(404, 249)
-        Me.Controls.AddRange(New Control() {Me.lstRules, Me.cboField, Me.cboOperator, Me.cboValue, Me.btnColor, Me.btnAdd, Me.btnRemove, Me.btnOK, Me.btnCancel})
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.MaximizeBox = False
-        Me.MinimizeBox = False
-        Me.ShowInTaskbar = False
-        Me.StartPosition = FormStartPosition.CenterParent
         Me.Text = "Automatic Formatting"
         Me.ResumeLayout(False)
     End Sub
@@ -120,13 +103,6 @@ Public Class FormatsForm
         For Each item As TimeLineValueListItem In mTimeline.Fields(CStr(Me.cboField.SelectedItem)).ValueList
             Me.cboValue.Items.Add(item.Text)
         Next
-    End Sub
-
-    Private Sub btnColor_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnColor.Click
-        Using dlg As New ColorDialog()
-            dlg.Color = Me.btnColor.BackColor
-            If dlg.ShowDialog(Me) = DialogResult.OK Then Me.btnColor.BackColor = dlg.Color
-        End Using
     End Sub
 
     Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAdd.Click

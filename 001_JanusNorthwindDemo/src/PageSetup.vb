@@ -15,7 +15,6 @@ Public Class PageSetup
     Friend rbLandscape As RadioButton
     Friend nudMargins(3) As NumericUpDown
     Friend WithEvents btnOK As Button
-    Friend btnCancel As Button
 
     Public Sub New()
         InitializeComponent()
@@ -23,21 +22,14 @@ Public Class PageSetup
 
     Private Sub InitializeComponent()
         Dim captions() As String = {"Left:", "Right:", "Top:", "Bottom:"}
-        Dim lblPaper As New Label()
         Dim grpMargins As New GroupBox()
         Me.cboPaper = New ComboBox()
         Me.rbPortrait = New RadioButton()
         Me.rbLandscape = New RadioButton()
-        Me.btnOK = New Button()
-        Me.btnCancel = New Button()
         Me.SuspendLayout()
-        lblPaper.AutoSize = True
-        lblPaper.Location = New Point(12, 15)
-        lblPaper.Text = "Paper size:"
         Me.cboPaper.DropDownStyle = ComboBoxStyle.DropDownList
-        Me.cboPaper.Location = New Point(90, 12)
         Me.cboPaper.Name = "cboPaper"
-        Me.cboPaper.Size = New Size(150, 21)
+        AddField(Me, "Paper size:", Me.cboPaper, 12, New Size(150, 21))
         For Each paper As PaperSize In mPapers
             Me.cboPaper.Items.Add(paper.PaperName)
         Next
@@ -64,23 +56,9 @@ Public Class PageSetup
             grpMargins.Controls.Add(lbl)
             grpMargins.Controls.Add(Me.nudMargins(i))
         Next
-        Me.btnOK.DialogResult = DialogResult.OK
-        Me.btnOK.Location = New Point(84, 164)
-        Me.btnOK.Name = "btnOK"
-        Me.btnOK.Text = "OK"
-        Me.btnCancel.DialogResult = DialogResult.Cancel
-        Me.btnCancel.Location = New Point(165, 164)
-        Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Text = "Cancel"
-        Me.AcceptButton = Me.btnOK
-        Me.CancelButton = Me.btnCancel
+        Me.Controls.AddRange(New Control() {Me.rbPortrait, Me.rbLandscape, grpMargins})
+        Me.btnOK = AddButtons(Me, 84, 164, True)
         Me.ClientSize = New Size(254, 199)
-        Me.Controls.AddRange(New Control() {lblPaper, Me.cboPaper, Me.rbPortrait, Me.rbLandscape, grpMargins, Me.btnOK, Me.btnCancel})
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.MaximizeBox = False
-        Me.MinimizeBox = False
-        Me.ShowInTaskbar = False
-        Me.StartPosition = FormStartPosition.CenterParent
         Me.Text = "Page Setup"
         Me.ResumeLayout(False)
     End Sub

@@ -5,8 +5,6 @@ Public Class RecurrenceOptionDialog
     Friend lblMessage As Label
     Friend rbOccurrence As RadioButton
     Friend rbSeries As RadioButton
-    Friend btnOK As Button
-    Friend btnCancel As Button
 
     Public Sub New()
         InitializeComponent()
@@ -16,8 +14,6 @@ Public Class RecurrenceOptionDialog
         Me.lblMessage = New Label()
         Me.rbOccurrence = New RadioButton()
         Me.rbSeries = New RadioButton()
-        Me.btnOK = New Button()
-        Me.btnCancel = New Button()
         Me.SuspendLayout()
         Me.lblMessage.Location = New Point(12, 12)
         Me.lblMessage.Name = "lblMessage"
@@ -29,23 +25,9 @@ Public Class RecurrenceOptionDialog
         Me.rbSeries.Location = New Point(30, 84)
         Me.rbSeries.Name = "rbSeries"
         Me.rbSeries.Size = New Size(250, 22)
-        Me.btnOK.DialogResult = DialogResult.OK
-        Me.btnOK.Location = New Point(156, 118)
-        Me.btnOK.Name = "btnOK"
-        Me.btnOK.Text = "OK"
-        Me.btnCancel.DialogResult = DialogResult.Cancel
-        Me.btnCancel.Location = New Point(237, 118)
-        Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Text = "Cancel"
-        Me.AcceptButton = Me.btnOK
-        Me.CancelButton = Me.btnCancel
+        Me.Controls.AddRange(New Control() {Me.lblMessage, Me.rbOccurrence, Me.rbSeries})
+        AddButtons(Me, 156, 118, True)
         Me.ClientSize = New Size(324, 153)
-        Me.Controls.AddRange(New Control() {Me.lblMessage, Me.rbOccurrence, Me.rbSeries, Me.btnOK, Me.btnCancel})
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.MaximizeBox = False
-        Me.MinimizeBox = False
-        Me.ShowInTaskbar = False
-        Me.StartPosition = FormStartPosition.CenterParent
         Me.ResumeLayout(False)
     End Sub
 

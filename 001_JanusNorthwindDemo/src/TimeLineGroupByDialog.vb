@@ -6,8 +6,6 @@ Public Class TimeLineGroupByDialog
 
     Private Const NoField As String = "(none)"
     Friend cboGroups(2) As ComboBox
-    Friend WithEvents btnOK As Button
-    Friend WithEvents btnCancel As Button
     Friend WithEvents btnClear As Button
 
     Public Sub New()
@@ -16,43 +14,18 @@ Public Class TimeLineGroupByDialog
 
     Private Sub InitializeComponent()
         Dim captions() As String = {"Group items by", "Then by", "Then by"}
-        Me.btnOK = New Button()
-        Me.btnCancel = New Button()
         Me.btnClear = New Button()
         Me.SuspendLayout()
         For i As Integer = 0 To 2
-            Dim lbl As New Label()
-            lbl.AutoSize = True
-            lbl.Location = New Point(12 + i * 16, 14 + i * 52)
-            lbl.Text = captions(i)
             Me.cboGroups(i) = New ComboBox()
-            Me.cboGroups(i).DropDownStyle = ComboBoxStyle.DropDownList
-            Me.cboGroups(i).Location = New Point(12 + i * 16, 32 + i * 52)
-            Me.cboGroups(i).Name = "cboGroup" & i
-            Me.cboGroups(i).Size = New Size(200, 21)
-            Me.Controls.Add(lbl)
-            Me.Controls.Add(Me.cboGroups(i))
+            AddRow(Me, captions(i), Me.cboGroups(i), "cboGroup" & i, 14 + i * 52, 12 + i * 16)
         Next
-        Me.btnOK.Location = New Point(270, 12)
-        Me.btnOK.Name = "btnOK"
-        Me.btnOK.Text = "OK"
-        Me.btnOK.DialogResult = DialogResult.OK
-        Me.btnCancel.Location = New Point(270, 42)
-        Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Text = "Cancel"
-        Me.btnCancel.DialogResult = DialogResult.Cancel
+        AddButtons(Me, 270)
         Me.btnClear.Location = New Point(270, 72)
         Me.btnClear.Name = "btnClear"
         Me.btnClear.Text = "Clear All"
-        Me.AcceptButton = Me.btnOK
-        Me.CancelButton = Me.btnCancel
+        Me.Controls.Add(Me.btnClear)
         Me.ClientSize = New Size(360, 172)
-        Me.Controls.AddRange(New Control() {Me.btnOK, Me.btnCancel, Me.btnClear})
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.MaximizeBox = False
-        Me.MinimizeBox = False
-        Me.ShowInTaskbar = False
-        Me.StartPosition = FormStartPosition.CenterParent
         Me.Text = "Group By"
         Me.ResumeLayout(False)
         Me.PerformLayout()

@@ -6,53 +6,24 @@ Public Class TimescaleForm
 
     Friend cboInterval As ComboBox
     Friend dtpFirstDate As DateTimePicker
-    Friend btnOK As Button
-    Friend btnCancel As Button
 
     Public Sub New()
         InitializeComponent()
     End Sub
 
     Private Sub InitializeComponent()
-        Dim lblInterval As New Label()
-        Dim lblFirstDate As New Label()
         Me.cboInterval = New ComboBox()
         Me.dtpFirstDate = New DateTimePicker()
-        Me.btnOK = New Button()
-        Me.btnCancel = New Button()
         Me.SuspendLayout()
-        lblInterval.AutoSize = True
-        lblInterval.Location = New Point(12, 15)
-        lblInterval.Text = "Show:"
         Me.cboInterval.DropDownStyle = ComboBoxStyle.DropDownList
         Me.cboInterval.Items.AddRange(New Object() {"Days", "Weeks", "Months"})
-        Me.cboInterval.Location = New Point(90, 12)
         Me.cboInterval.Name = "cboInterval"
-        Me.cboInterval.Size = New Size(150, 21)
-        lblFirstDate.AutoSize = True
-        lblFirstDate.Location = New Point(12, 45)
-        lblFirstDate.Text = "First date:"
+        AddField(Me, "Show:", Me.cboInterval, 12, New Size(150, 21))
         Me.dtpFirstDate.Format = DateTimePickerFormat.Short
-        Me.dtpFirstDate.Location = New Point(90, 42)
         Me.dtpFirstDate.Name = "dtpFirstDate"
-        Me.dtpFirstDate.Size = New Size(150, 20)
-        Me.btnOK.DialogResult = DialogResult.OK
-        Me.btnOK.Location = New Point(84, 80)
-        Me.btnOK.Name = "btnOK"
-        Me.btnOK.Text = "OK"
-        Me.btnCancel.DialogResult = DialogResult.Cancel
-        Me.btnCancel.Location = New Point(165, 80)
-        Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Text = "Cancel"
-        Me.AcceptButton = Me.btnOK
-        Me.CancelButton = Me.btnCancel
+        AddField(Me, "First date:", Me.dtpFirstDate, 42, New Size(150, 20))
+        AddButtons(Me, 84, 80, True)
         Me.ClientSize = New Size(254, 115)
-        Me.Controls.AddRange(New Control() {lblInterval, Me.cboInterval, lblFirstDate, Me.dtpFirstDate, Me.btnOK, Me.btnCancel})
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.MaximizeBox = False
-        Me.MinimizeBox = False
-        Me.ShowInTaskbar = False
-        Me.StartPosition = FormStartPosition.CenterParent
         Me.Text = "Timescale"
         Me.ResumeLayout(False)
         Me.PerformLayout()

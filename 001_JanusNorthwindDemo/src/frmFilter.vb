@@ -36,30 +36,6 @@ Public Class frmFilter
         Me.ResumeLayout(False)
     End Sub
 
-    ''' <summary>Adds a label and a drop-down list below it.</summary>
-    Friend Shared Sub AddRow(ByVal form As Form, ByVal caption As String, ByVal combo As ComboBox, ByVal name As String, ByVal top As Integer)
-        combo.DropDownStyle = ComboBoxStyle.DropDownList
-        combo.Location = New Point(12, top + 18)
-        combo.Name = name
-        combo.Size = New Size(200, 21)
-        form.Controls.Add(New Label() With {.AutoSize = True, .Location = New Point(12, top), .Text = caption})
-        form.Controls.Add(combo)
-    End Sub
-
-    ''' <summary>Adds OK and Cancel at the right and makes the form a fixed dialog.</summary>
-    Friend Shared Sub AddButtons(ByVal form As Form, ByVal left As Integer)
-        Dim ok As New Button() With {.Name = "btnOK", .Text = "OK", .DialogResult = DialogResult.OK, .Location = New Point(left, 12)}
-        Dim cancel As New Button() With {.Name = "btnCancel", .Text = "Cancel", .DialogResult = DialogResult.Cancel, .Location = New Point(left, 42)}
-        form.Controls.AddRange(New Control() {ok, cancel})
-        form.AcceptButton = ok
-        form.CancelButton = cancel
-        form.FormBorderStyle = FormBorderStyle.FixedDialog
-        form.MaximizeBox = False
-        form.MinimizeBox = False
-        form.ShowInTaskbar = False
-        form.StartPosition = FormStartPosition.CenterParent
-    End Sub
-
     ''' <summary>The root table's columns in display order, their captions filling the list after "(none)".</summary>
     Friend Shared Function FillColumns(ByVal grid As GridEX, ByVal combo As ComboBox) As List(Of GridEXColumn)
         Dim columns As New List(Of GridEXColumn)

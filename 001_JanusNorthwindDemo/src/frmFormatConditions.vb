@@ -10,7 +10,7 @@ Public Class frmFormatConditions
     Friend WithEvents cboColumn As ComboBox
     Friend WithEvents cboOperator As ComboBox
     Friend WithEvents txtValue As TextBox
-    Friend WithEvents btnColor As Button
+    Friend btnColor As Button
     Friend WithEvents chkBold As CheckBox
     Friend WithEvents btnAdd As Button
     Friend WithEvents btnRemove As Button
@@ -30,8 +30,8 @@ Public Class frmFormatConditions
         Me.lstRules.Name = "lstRules"
         Me.lstRules.Size = New Size(400, 110)
         Me.Controls.Add(Me.lstRules)
-        frmFilter.AddRow(Me, "Field", Me.cboColumn, "cboColumn", 130)
-        frmFilter.AddRow(Me, "Condition", Me.cboOperator, "cboOperator", 178)
+        AddRow(Me, "Field", Me.cboColumn, "cboColumn", 130)
+        AddRow(Me, "Condition", Me.cboOperator, "cboOperator", 178)
         Me.cboOperator.Items.AddRange(frmFilter.OperatorNames)
         Me.txtValue.Location = New Point(12, 244)
         Me.txtValue.Name = "txtValue"
@@ -41,6 +41,7 @@ Public Class frmFormatConditions
         Me.btnColor.Name = "btnColor"
         Me.btnColor.Size = New Size(90, 23)
         Me.btnColor.Text = "Colour..."
+        AddHandler Me.btnColor.Click, AddressOf PickColor
         Me.chkBold.AutoSize = True
         Me.chkBold.Location = New Point(230, 198)
         Me.chkBold.Name = "chkBold"
@@ -53,7 +54,7 @@ Public Class frmFormatConditions
         Me.btnRemove.Text = "&Remove"
         Me.Controls.AddRange(New Control() {New Label() With {.AutoSize = True, .Location = New Point(12, 226), .Text = "Value"}, _
             Me.txtValue, Me.btnColor, Me.chkBold, Me.btnAdd, Me.btnRemove})
-        frmFilter.AddButtons(Me, 430)
+        AddButtons(Me, 430)
         Me.ClientSize = New Size(520, 280)
         Me.Text = "Automatic Formatting"
         Me.ResumeLayout(False)
@@ -102,12 +103,5 @@ Public Class frmFormatConditions
         If index < 0 Then Return
         mRules.RemoveAt(index)
         Me.lstRules.Items.RemoveAt(index)
-    End Sub
-
-    Private Sub btnColor_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnColor.Click
-        Using dialog As New ColorDialog()
-            dialog.Color = Me.btnColor.BackColor
-            If dialog.ShowDialog(Me) = DialogResult.OK Then Me.btnColor.BackColor = dialog.Color
-        End Using
     End Sub
 End Class

@@ -17,14 +17,14 @@ Public Class frmFormatView
         Me.lblFont = New Label()
         Me.btnFont = New Button()
         Me.SuspendLayout()
-        frmFilter.AddRow(Me, "View", Me.cboView, "cboView", 12)
+        AddRow(Me, "View", Me.cboView, "cboView", 12)
         Me.cboView.Items.AddRange(New String() {"Table", "Card"})
         Me.chkGroupByBox.AutoSize = True
         Me.chkGroupByBox.Location = New Point(12, 64)
         Me.chkGroupByBox.Name = "chkGroupByBox"
         Me.chkGroupByBox.Text = "Show group by box"
         Me.Controls.Add(Me.chkGroupByBox)
-        frmFilter.AddRow(Me, "Grid lines", Me.cboGridLines, "cboGridLines", 92)
+        AddRow(Me, "Grid lines", Me.cboGridLines, "cboGridLines", 92)
         Me.cboGridLines.Items.AddRange([Enum].GetNames(GetType(GridLines)))
         Me.lblFont.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.lblFont.Location = New Point(12, 150)
@@ -35,7 +35,7 @@ Public Class frmFormatView
         Me.btnFont.Name = "btnFont"
         Me.btnFont.Text = "&Font..."
         Me.Controls.AddRange(New Control() {Me.lblFont, Me.btnFont})
-        frmFilter.AddButtons(Me, 310)
+        AddButtons(Me, 310)
         Me.ClientSize = New Size(400, 190)
         Me.Text = "Format View"
         Me.ResumeLayout(False)

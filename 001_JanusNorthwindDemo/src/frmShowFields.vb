@@ -27,7 +27,7 @@ Public Class frmShowFields
         Me.btnMoveDown.Text = "Move &Down"
         Me.Controls.AddRange(New Control() {New Label() With {.AutoSize = True, .Location = New Point(12, 12), .Text = "Show these fields in this order:"}, _
             Me.lstFields, Me.btnMoveUp, Me.btnMoveDown})
-        frmFilter.AddButtons(Me, 240)
+        AddButtons(Me, 240)
         Me.ClientSize = New Size(330, 272)
         Me.Text = "Show Fields"
         Me.ResumeLayout(False)

@@ -16,7 +16,7 @@ Public Class frmSort
         For i As Integer = 0 To 2
             Me.cboFields(i) = New ComboBox()
             Me.cboOrders(i) = New ComboBox()
-            frmFilter.AddRow(Me, If(i = 0, "Sort items by", "Then by"), Me.cboFields(i), "cboField" & i, 12 + i * 52)
+            AddRow(Me, If(i = 0, "Sort items by", "Then by"), Me.cboFields(i), "cboField" & i, 12 + i * 52)
             Me.cboOrders(i).DropDownStyle = ComboBoxStyle.DropDownList
             Me.cboOrders(i).Items.AddRange(New String() {"Ascending", "Descending"})
             Me.cboOrders(i).Location = New Point(220, 30 + i * 52)
@@ -29,7 +29,7 @@ Public Class frmSort
         Me.btnClear.Name = "btnClear"
         Me.btnClear.Text = "Clear All"
         Me.Controls.Add(Me.btnClear)
-        frmFilter.AddButtons(Me, 340)
+        AddButtons(Me, 340)
         Me.ClientSize = New Size(430, 172)
         Me.Text = "Sort"
         Me.ResumeLayout(False)

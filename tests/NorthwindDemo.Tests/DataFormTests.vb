@@ -94,7 +94,8 @@ Public Class DataFormTests
         Return Convert.ToInt32(Scalar(sql))
     End Function
 
-    Private Shared Sub DoubleClick(app As RunningApp, column As String, value As Object)
+    ' Opens the record form T of the record with this value, as a double click on it does.
+    Private Shared Function DoubleClick(Of T As DataForm)(app As RunningApp, column As String, value As Object) As T
         Dim grid As GridEX = app.Grid()
         Dim record = app.Records().First(Function(r) Object.Equals(r.Cells(column).Value, value))
         grid.CurrentCell = grid.Rows(record.RowIndex).Cells(0)
@@ -102,29 +103,33 @@ Public Class DataFormTests
         Cursor.Position = grid.PointToScreen(New Drawing.Point(cell.X + 5, cell.Y + 5))
         Invoke(grid, "OnDoubleClick", EventArgs.Empty)
         Application.DoEvents()
-    End Sub
+        Return Opened(Of T)()
+    End Function
+
+    ' Opens the folder and, by its New command, the record form T of a new record.
+    Private Shared Function AddNew(Of T As DataForm)(app As RunningApp, folder As String) As T
+        app.ChooseFolder(folder)
+        Command(app, "tsbNew")
+        Return Opened(Of T)()
+    End Function
 
     <Fact>
     Public Sub Customers_AddFromCommandAndDashboard_EditOnDoubleClick_CancelKeepsAll()
         Using app As New RunningApp()
-            app.ChooseFolder("Customers")
-            Command(app, "tsbNew")
-            Dim form = Opened(Of CustomerDataForm)()
+            Dim form = AddNew(Of CustomerDataForm)(app, "Customers")
             Type(form, "CustomerID", "ZZONE")
             Type(form, "CompanyName", "Zed One")
             Press(form, "btnOK")
             Assert.Equal("Zed One", Scalar("SELECT CompanyName FROM Customers WHERE CustomerID = 'ZZONE'"))
             Assert.True(Shown(app, "CustomerID", "ZZONE"))
 
-            DoubleClick(app, "CustomerID", "ZZONE")
-            form = Opened(Of CustomerDataForm)()
+            form = DoubleClick(Of CustomerDataForm)(app, "CustomerID", "ZZONE")
             Assert.Equal("Zed One", Field(Of Control)(form, "CompanyName").Text)
             Type(form, "CompanyName", "Zed Renamed")
             Press(form, "btnOK")
             Assert.Equal("Zed Renamed", Scalar("SELECT CompanyName FROM Customers WHERE CustomerID = 'ZZONE'"))
 
-            DoubleClick(app, "CustomerID", "ZZONE")
-            form = Opened(Of CustomerDataForm)()
+            form = DoubleClick(Of CustomerDataForm)(app, "CustomerID", "ZZONE")
             Type(form, "CompanyName", "Not Saved")
             Press(form, "btnCancel")
             Assert.False(form.Visible)
@@ -148,9 +153,7 @@ Public Class DataFormTests
         Dim chang = Product("Chang")
         Dim syrup = Product("Aniseed Syrup")
         Using app As New RunningApp()
-            app.ChooseFolder("Suppliers")
-            Command(app, "tsbNew")
-            Dim form = Opened(Of SupplierDataForm)()
+            Dim form = AddNew(Of SupplierDataForm)(app, "Suppliers")
             Type(form, "CompanyName", "Zed Supply")
             Check(form, "lstProducts", "Chai", True)
             Check(form, "lstProducts", "Chang", True)
@@ -160,8 +163,7 @@ Public Class DataFormTests
             Assert.Equal({chai, chang}, Ids("SELECT ProductID FROM Suppliers_Products WHERE SupplierID = " & id))
             Assert.True(Shown(app, "SupplierID", id))
 
-            DoubleClick(app, "SupplierID", id)
-            form = Opened(Of SupplierDataForm)()
+            form = DoubleClick(Of SupplierDataForm)(app, "SupplierID", id)
             Type(form, "City", "Zedville")
             Check(form, "lstProducts", "Chang", False)
             Check(form, "lstProducts", "Aniseed Syrup", True)
@@ -175,9 +177,7 @@ Public Class DataFormTests
     <Fact>
     Public Sub Employees_AddAndEdit_ReportsToChosenFromTheEmployeeList()
         Using app As New RunningApp()
-            app.ChooseFolder("Employees")
-            Command(app, "tsbNew")
-            Dim form = Opened(Of EmployeeDataForm)()
+            Dim form = AddNew(Of EmployeeDataForm)(app, "Employees")
             Type(form, "FirstName", "Zoe")
             Type(form, "LastName", "Zed")
             Choose(form, "ReportsTo", "Andrew Fuller")
@@ -185,8 +185,7 @@ Public Class DataFormTests
             Dim id = Int("SELECT EmployeeID FROM Employees WHERE LastName = 'Zed'")
             Assert.Equal(1, Int("SELECT ReportsTo FROM Employees WHERE EmployeeID = " & id))
 
-            DoubleClick(app, "EmployeeID", id)
-            form = Opened(Of EmployeeDataForm)()
+            form = DoubleClick(Of EmployeeDataForm)(app, "EmployeeID", id)
             Assert.Equal("Andrew Fuller", Field(Of Control)(form, "ReportsTo").Text)
             Choose(form, "ReportsTo", "Nancy Davolio")
             Type(form, "Title", "Tester")
@@ -200,9 +199,7 @@ Public Class DataFormTests
     Public Sub Products_AddWithCategoriesAndSuppliers_Edit_AndProductsOrderedListsTheLines()
         Dim lastID = Int("SELECT MAX(ProductID) FROM Products")
         Using app As New RunningApp()
-            app.ChooseFolder("Products")
-            Command(app, "tsbNew")
-            Dim form = Opened(Of ProductDataForm)()
+            Dim form = AddNew(Of ProductDataForm)(app, "Products")
             Type(form, "ProductName", "Zed Cola")
             Type(form, "UnitPrice", "2.5")
             Check(form, "lstCategories", "Beverages", True)
@@ -213,8 +210,7 @@ Public Class DataFormTests
             Assert.Equal("Beverages", Scalar("SELECT CategoryName FROM Product_Categories JOIN Categories USING (CategoryID) WHERE ProductID = " & id))
             Assert.Equal("Exotic Liquids", Scalar("SELECT CompanyName FROM Suppliers_Products JOIN Suppliers USING (SupplierID) WHERE ProductID = " & id))
 
-            DoubleClick(app, "ProductID", id)
-            form = Opened(Of ProductDataForm)()
+            form = DoubleClick(Of ProductDataForm)(app, "ProductID", id)
             Type(form, "ProductName", "Zed Cola Light")
             Check(form, "lstCategories", "Beverages", False)
             Check(form, "lstCategories", "Confections", True)
@@ -222,8 +218,7 @@ Public Class DataFormTests
             Assert.Equal("Zed Cola Light", Scalar("SELECT ProductName FROM Products WHERE ProductID = " & id))
             Assert.Equal("Confections", Scalar("SELECT CategoryName FROM Product_Categories JOIN Categories USING (CategoryID) WHERE ProductID = " & id))
 
-            DoubleClick(app, "ProductName", "Chai")
-            form = Opened(Of ProductDataForm)()
+            form = DoubleClick(Of ProductDataForm)(app, "ProductName", "Chai")
             Field(Of TabControl)(form, "uiTab1").SelectedIndex = 1
             Dim ordered = Field(Of GridEX)(form, "jsgProducts")
             Assert.Equal(Int("SELECT COUNT(*) FROM `Order Details` WHERE ProductID = " & Product("Chai")), ordered.RecordCount)
@@ -238,9 +233,7 @@ Public Class DataFormTests
         Dim chai = Product("Chai")
         Dim chang = Product("Chang")
         Using app As New RunningApp()
-            app.ChooseFolder("Orders")
-            Command(app, "tsbNew")
-            Dim form = Opened(Of OrderDataForm)()
+            Dim form = AddNew(Of OrderDataForm)(app, "Orders")
             Choose(form, "EmployeeID", "Nancy Davolio")
             Type(form, "ShipName", "Zed")
             Dim lines = Field(Of DataGridView)(form, "gridLines")
@@ -252,8 +245,7 @@ Public Class DataFormTests
             Assert.Equal(2, Int("SELECT EmployeeID FROM Orders WHERE OrderID = " & id))
             Assert.Equal({77, 78}, Ids("SELECT Quantity FROM `Order Details` WHERE OrderID = " & id))
 
-            DoubleClick(app, "OrderID", id)
-            form = Opened(Of OrderDataForm)()
+            form = DoubleClick(Of OrderDataForm)(app, "OrderID", id)
             lines = Field(Of DataGridView)(form, "gridLines")
             Assert.Equal(3, lines.Rows.Count) ' with the row for a new line
             lines.Focus()
@@ -286,8 +278,7 @@ Public Class DataFormTests
             Assert.False(Shown(app, "CustomerID", "ZZDA") OrElse Shown(app, "CustomerID", "ZZDB"))
             Assert.Empty(mMessages)
 
-            DoubleClick(app, "CustomerID", "ZZDC")
-            Press(Opened(Of CustomerDataForm)(), "btnDelete")
+            Press(DoubleClick(Of CustomerDataForm)(app, "CustomerID", "ZZDC"), "btnDelete")
             Assert.Equal(0, Int("SELECT COUNT(*) FROM Customers WHERE CustomerID = 'ZZDC'"))
             Assert.False(Shown(app, "CustomerID", "ZZDC"))
 
@@ -302,9 +293,7 @@ Public Class DataFormTests
     <Fact>
     Public Sub RequiredField_LeftEmpty_IsRefusedWithAMessage_AndTheFormKeepsTheEdits()
         Using app As New RunningApp()
-            app.ChooseFolder("Customers")
-            Command(app, "tsbNew")
-            Dim form = Opened(Of CustomerDataForm)()
+            Dim form = AddNew(Of CustomerDataForm)(app, "Customers")
             Press(form, "btnOK")
             Assert.Contains("CustomerID", Assert.Single(mMessages))
             Type(form, "CustomerID", "ZZREQ")
