@@ -40,13 +40,18 @@ Public MustInherit Class DataProvider
         Return mDataLoaded
     End Function
 
-    ' A successful save also drops the cached look-up lists, so they are read again.
     Public Function Update() As Boolean
-        Return Run(AddressOf UpdateCore) AndAlso Global.Janus.NorthwindApp.NorthwindApplication.ClearLists()
+        Return Saved(Run(AddressOf UpdateCore))
     End Function
 
     Public Function UpdateDataRow(ByVal row As DataRow) As Boolean
-        Return Run(Function() UpdateDataRowCore(row)) AndAlso Global.Janus.NorthwindApp.NorthwindApplication.ClearLists()
+        Return Saved(Run(Function() UpdateDataRowCore(row)))
+    End Function
+
+    ' A successful save also drops the cached look-up lists, so they are read again.
+    Private Shared Function Saved(ByVal ok As Boolean) As Boolean
+        If ok Then Global.Janus.NorthwindApp.NorthwindApplication.ClearLists()
+        Return ok
     End Function
 
     ' A failed fill or save is traced and reported as False.

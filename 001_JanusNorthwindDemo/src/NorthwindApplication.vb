@@ -23,11 +23,10 @@ Namespace Global.Janus
                 Return table
             End Function
 
-            ''' <summary>Drops the cached lists; always returns True.</summary>
-            Friend Shared Function ClearLists() As Boolean
+            ''' <summary>Drops the cached lists.</summary>
+            Friend Shared Sub ClearLists()
                 sLists = Nothing
-                Return True
-            End Function
+            End Sub
 
             Public Shared Function GetCountriesTable() As DataTable
                 Return GetList("CountriesFlag")
