@@ -135,12 +135,17 @@ Public Class ApplicationFolder
         Return view
     End Function
 
-    ''' <summary>The views already created, for saving their settings.</summary>
-    Public ReadOnly Property CreatedViews() As ICollection(Of ContentViewControl)
-        Get
-            Return mViews.Values
-        End Get
-    End Property
+    ''' <summary>The views already created in this folder and the folders below it.</summary>
+    Public Function CreatedViews() As List(Of ContentViewControl)
+        Dim views As New List(Of ContentViewControl)
+        For Each view As ContentViewControl In mViews.Values
+            If view IsNot Nothing Then views.Add(view)
+        Next
+        For Each child As ApplicationFolder In mChildFolders
+            views.AddRange(child.CreatedViews())
+        Next
+        Return views
+    End Function
 
     Public Function CreatePreviewControl() As Control
         Dim t As Type = GetPreviewControlType

@@ -225,7 +225,9 @@ Public Class DataForm
     ''' </summary>
     Private Function Save(ByVal row As DataRow, ByVal deletedKey() As Object) As Boolean
         Dim views As New List(Of ContentViewControl)
-        If NorthwindApp.RootFolder IsNot Nothing Then FindViews(NorthwindApp.RootFolder, views)
+        If NorthwindApp.RootFolder IsNot Nothing Then
+            views = NorthwindApp.RootFolder.CreatedViews().FindAll(Function(v) v.DataProvider IsNot Nothing AndAlso v.DataProvider.GetType().FullName = mDataProviderTypeName)
+        End If
         Dim provider As DataProvider
         If views.Count > 0 Then
             provider = views(0).DataProvider
@@ -253,15 +255,6 @@ Public Class DataForm
         Next
         Return True
     End Function
-
-    Private Sub FindViews(ByVal folder As ApplicationFolder, ByVal views As List(Of ContentViewControl))
-        For Each view As ContentViewControl In folder.CreatedViews
-            If view IsNot Nothing AndAlso view.DataProvider IsNot Nothing AndAlso view.DataProvider.GetType().FullName = mDataProviderTypeName Then views.Add(view)
-        Next
-        For Each child As ApplicationFolder In folder.ChildFolders
-            FindViews(child, views)
-        Next
-    End Sub
 
     Private Shared Sub ShowMessageBox(ByVal text As String)
         MessageBox.Show(text, NorthwindApp.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -179,15 +179,8 @@ Public Class MainForm
     ''' <summary>Every view shown in this session writes its layout into the settings data set.</summary>
     Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
         MyBase.OnFormClosing(e)
-        SaveViewSettings(NorthwindApp.RootFolder)
-    End Sub
-
-    Private Sub SaveViewSettings(ByVal folder As ApplicationFolder)
-        For Each view As ContentViewControl In folder.CreatedViews
-            If view IsNot Nothing Then view.SaveSettings()
-        Next
-        For Each child As ApplicationFolder In folder.ChildFolders
-            SaveViewSettings(child)
+        For Each view As ContentViewControl In NorthwindApp.RootFolder.CreatedViews()
+            view.SaveSettings()
         Next
     End Sub
 End Class
