@@ -153,11 +153,8 @@ Public Class DataForm
 
     ''' <summary>Fills a table of this data set with the database rows that refer to the current record.</summary>
     Protected Sub FillRelated(ByVal table As DataTable, ByVal keyColumn As String)
-        Dim sql As String = "SELECT * FROM `" & table.TableName & "` WHERE `" & keyColumn & "` = ?"
-        Using adapter As New Odbc.OdbcDataAdapter(sql, My.Settings.NorthwindConnectionString)
-            adapter.SelectCommand.Parameters.AddWithValue(keyColumn, Me.DataRowView(keyColumn))
-            adapter.Fill(table)
-        End Using
+        Dim adapter As New NorthwindDataTableAdapters.NorthwindTableAdapter(table.TableName)
+        adapter.FillBy(keyColumn, Me.DataRowView(keyColumn), table)
     End Sub
 
     ''' <summary>

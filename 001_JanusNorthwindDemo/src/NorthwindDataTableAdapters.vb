@@ -72,8 +72,13 @@ Namespace NorthwindDataTableAdapters
         End Function
 
         Public Function FillByProduct(ByVal productID As Integer, ByVal table As DataTable) As Integer
-            Using command As New OdbcCommand(SelectText() & " WHERE ProductID = ?", mConnection)
-                command.Parameters.Add("ProductID", OdbcType.Int).Value = productID
+            Return FillBy("ProductID", productID, table)
+        End Function
+
+        ' Fills the table with the rows whose column holds the value.
+        Public Function FillBy(ByVal column As String, ByVal value As Object, ByVal table As DataTable) As Integer
+            Using command As New OdbcCommand(SelectText() & " WHERE `" & column & "` = ?", mConnection)
+                command.Parameters.AddWithValue(column, value)
                 If mClearBeforeFill Then table.Clear()
                 Using adapter As New OdbcDataAdapter(command)
                     Return adapter.Fill(table)
