@@ -21,6 +21,11 @@ static class Program
     static AccessibleAdapter Adapter(IUITechnologyElement e) { return (AccessibleAdapter)((object[])e.NativeElement)[0]; }
     static string Show(object e) { return e == null ? "null" : e is IUITechnologyElement ? e.GetType().Name + " '" + ((IUITechnologyElement)e).Name + "'" : e.ToString(); }
     static IQueryCondition Query(string property, string value) { return new PropertyCondition(property, value); }
+    static UITechnologyElement Open(IUITechnologyElement e, UITechnologyManager manager, IntPtr window)
+    {
+        Adapter(e).accDoDefaultAction(0);
+        return (UITechnologyElement)manager.GetFocusedElement(window);
+    }
     static string Stack(UITestActionStack s)
     {
         return string.Join(", ", s.ToArray().Select(a => a.GetType().Name + "(" + Show(a.UIElement)
@@ -85,10 +90,8 @@ static class Program
         Say("2", "Search Row3: " + Show(row3) + "; Search NoSuchRow: " + Show(Playback.Search(table, Query("Name", "NoSuchRow"))));
         Say("2", "cell " + Show(cell) + " (parent " + Show(gtm.GetParent(cell)) + "), Row0's "
             + Show(gtm.GetElementFromNativeElement(Native(Adapter(row0).Accessible.GetChild(0)))) + ", Category's " + Show(button));
-        Adapter(cell).accDoDefaultAction(0);
-        var editor = (UITechnologyElement)gtm.GetFocusedElement(grid.Handle);
-        Adapter(button).accDoDefaultAction(0);
-        var cellDropDown = (UITechnologyElement)gtm.GetFocusedElement(grid.Handle);
+        var editor = Open(cell, gtm, grid.Handle);
+        var cellDropDown = Open(button, gtm, grid.Handle);
         Say("2", "cell editor " + Show(editor) + " (parent " + Show(gtm.GetParent(editor)) + "), cell drop-down " + Show(cellDropDown));
         ((ListBox)Control.FromHandle(cellDropDown.WindowHandle)).Visible = false;
 
@@ -133,8 +136,7 @@ static class Program
         Say("4", "grid provider on the combo: level " + providers[0].GetControlSupportLevel(comboCtl) + ", specialized class " + refused);
 
         // 5. Action filters on recorded action stacks
-        Adapter(cell).accDoDefaultAction(0);
-        editor = (UITechnologyElement)gtm.GetFocusedElement(grid.Handle);
+        editor = Open(cell, gtm, grid.Handle);
         var stack = new UITestActionStack();
         grid.EditingControl.Text = "Ki";
         stack.Record(new SendKeysAction(editor) { Text = "Ki" });
@@ -146,8 +148,7 @@ static class Program
             stack.Record(new SendKeysAction(editor) { Text = key });
         Say("5", "Enter, Escape, Tab, Left, Right in the cell editor: " + Stack(stack));
         grid.EndEdit();
-        Adapter(button).accDoDefaultAction(0);
-        cellDropDown = (UITechnologyElement)gtm.GetFocusedElement(grid.Handle);
+        cellDropDown = Open(button, gtm, grid.Handle);
         ((ListBox)Control.FromHandle(cellDropDown.WindowHandle)).SelectedIndex = 1;
         stack = new UITestActionStack();
         stack.Record(new DragDropAction((UITechnologyElement)button, MouseButtons.Left, new Point(4, 4), cellDropDown));
@@ -161,8 +162,7 @@ static class Program
         stack.Record(new SendKeysAction((UITechnologyElement)inner) { Text = "ond" });
         stack.Record(new SendKeysAction((UITechnologyElement)inner) { Text = "{Enter}" });
         Say("5", "click, typing sec, ond, Enter in the edit box's inner text box: " + Stack(stack));
-        Adapter(comboEl).accDoDefaultAction(0);
-        var comboDropDown = (UITechnologyElement)etm.GetFocusedElement(form.Handle);
+        var comboDropDown = Open(comboEl, etm, form.Handle);
         ((ListBox)Control.FromHandle(comboDropDown.WindowHandle)).SelectedIndex = 2;
         stack = new UITestActionStack();
         stack.Record(new MouseAction(MouseButtons.Left, MouseActionType.Click, new Point(4, 4)) { UIElement = comboDropDown });

@@ -29,10 +29,8 @@ namespace Microsoft.VisualStudio.TestTools.UITest.Common
 
     public class MouseAction : UITestAction
     {
-        public MouseAction(MouseButtons button, MouseActionType actionType, Point location) { MouseButton = button; ActionType = actionType; Location = location; }
-        public MouseButtons MouseButton { get; private set; }
+        public MouseAction(MouseButtons button, MouseActionType actionType, Point location) { ActionType = actionType; }
         public MouseActionType ActionType { get; private set; }
-        public Point Location { get; private set; }
     }
 
     public class DragAction : UITestAction
@@ -102,15 +100,9 @@ namespace Microsoft.VisualStudio.TestTools.UITest.Common
         public abstract bool ProcessRule(IUITestActionStack actionStack);
     }
 
-    // In the order Record runs them: key presses are turned into compound actions before the
-    // general filters see them, and redundant actions are deleted before the final pass.
-    public enum UITestActionFilterCategory
-    {
-        Critical, PostCritical,
-        PreSimpleToCompoundActionConversion, SimpleToCompoundActionConversion, PostSimpleToCompoundActionConversion,
-        PreGeneral, General, PostGeneral,
-        PreRedundantActionDeletion, RedundantActionDeletion, PostRedundantActionDeletion, Finalize
-    }
+    // The categories the extension's filters use, in the order Record runs them: key presses are
+    // turned into compound actions before the general filters see them, the final pass comes last.
+    public enum UITestActionFilterCategory { PreSimpleToCompoundActionConversion, PreGeneral, Finalize }
 
     public enum UITestActionFilterType { Unary, Binary }
 }

@@ -72,10 +72,8 @@ namespace Microsoft.VisualStudio.TestTools.UITest.Extension
 
     public abstract class UITechnologyManager
     {
-        readonly Dictionary<UITechnologyManagerProperty, object> properties = new Dictionary<UITechnologyManagerProperty, object>();
-
         public abstract string TechnologyName { get; }
-        public virtual void SetTechnologyManagerProperty(UITechnologyManagerProperty propertyName, object propertyValue) { properties[propertyName] = propertyValue; }
+        public virtual void SetTechnologyManagerProperty(UITechnologyManagerProperty propertyName, object propertyValue) { }
 
         public virtual int GetControlSupportLevel(IntPtr windowHandle) { return 0; }
         public virtual IUITechnologyElement GetElementFromNativeElement(object nativeElement) { return null; }
@@ -125,7 +123,6 @@ namespace Microsoft.VisualStudio.TestTools.UITest.Extension
         public string[] SearchConfigurations { get; set; }
         public IUITechnologyElement Ancestor { get; set; }
         public IQueryCondition Condition { get; set; }
-        public override string ToString() { return Condition + ""; }
     }
 
     public interface IQueryCondition { }

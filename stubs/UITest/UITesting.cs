@@ -58,32 +58,24 @@ namespace Microsoft.VisualStudio.TestTools.UITesting
                 ?? GetCoreTechnologyManager(technologyName);
         }
 
-        // The manager that rates the window highest; the core MSAA manager when no extension beats it.
-        public static UITechnologyManager GetTechnologyManager(IntPtr windowHandle)
+        // The service that rates highest; the core one when no extension beats it.
+        static T Best<T>(T core, Func<T, int> level) where T : class
         {
-            UITechnologyManager best = msaa;
-            int level = msaa.GetControlSupportLevel(windowHandle);
-            foreach (var m in Services<UITechnologyManager>())
+            T best = core;
+            int top = level(core);
+            foreach (var s in Services<T>())
             {
-                int l = m.GetControlSupportLevel(windowHandle);
-                if (l > level) { best = m; level = l; }
+                int l = level(s);
+                if (l > top) { best = s; top = l; }
             }
             return best;
         }
+
+        public static UITechnologyManager GetTechnologyManager(IntPtr windowHandle) { return Best<UITechnologyManager>(msaa, m => m.GetControlSupportLevel(windowHandle)); }
 
         public static UITestPropertyProvider GetCorePropertyProvider(UITestControl uiControl) { return msaaProvider; }
 
-        public static UITestPropertyProvider GetPropertyProvider(UITestControl uiControl)
-        {
-            UITestPropertyProvider best = msaaProvider;
-            int level = msaaProvider.GetControlSupportLevel(uiControl);
-            foreach (var p in Services<UITestPropertyProvider>())
-            {
-                int l = p.GetControlSupportLevel(uiControl);
-                if (l > level) { best = p; level = l; }
-            }
-            return best;
-        }
+        public static UITestPropertyProvider GetPropertyProvider(UITestControl uiControl) { return Best<UITestPropertyProvider>(msaaProvider, p => p.GetControlSupportLevel(uiControl)); }
 
         // Runs a query (such as Name='Row3' && ControlType='Row') through the parent's technology manager.
         public static UITechnologyElement Search(UITechnologyElement parent, IQueryCondition condition)
@@ -334,8 +326,6 @@ namespace Microsoft.VisualStudio.TestTools.UITesting.WinControls
 
 namespace Microsoft.VisualStudio.TestTools.UITesting.HtmlControls
 {
-    public class HtmlControl : UITestControl
-    {
-        public HtmlControl(UITestControl container) : base(container) { }
-    }
+    // Only so the namespace the extension imports exists.
+    public class HtmlControl : UITestControl { }
 }
