@@ -42,7 +42,7 @@ namespace Janus.Windows.GridEX
 
             public GridPart(GridEX grid, R role, int row, int col) { this.grid = grid; this.role = role; this.row = row; this.col = col; }
 
-            private GridEXRow Row { get { var rows = grid.GetRows(); return row >= 0 && row < rows.Length ? rows[row] : null; } }
+            private GridEXRow Row => row >= 0 && row < grid.shown.Count ? grid.shown[row] : null;
             private GridEXColumn Column => Row == null ? null : grid.ShownColumn(Row, col);
             private int Headers => grid.ColumnHeadersVisible ? grid.Columns.Count : 0;
             private bool Expandable => Row != null && (Row.RowType == RowType.GroupHeader || Row.RowType == RowType.Record && Row.Table.ChildTables.Count > 0);
@@ -79,7 +79,7 @@ namespace Janus.Windows.GridEX
 
             public override int GetChildCount()
             {
-                if (role == R.Table) return Headers + grid.GetRows().Length;
+                if (role == R.Table) return Headers + grid.shown.Count;
                 if (role == R.Row) return (Expandable ? 1 : 0) + (Row.RowType == RowType.GroupHeader ? 0 : Math.Min(Row.Table.Columns.VisibleInOrder().Count, grid.Columns.Count));
                 return role == R.Cell && Column != null && Column.HasValueList && Row.RowType == RowType.Record ? 1 : 0;
             }

@@ -325,21 +325,22 @@ public partial class GridEX : DataGridView, ISupportInitialize
         RebuildView();
     }
 
-    internal DataTable BoundTable() { var v = BoundView(); return v != null ? v.Table : null; }
+    internal DataTable BoundTable() { object d = BoundData(); return d as DataTable ?? (d as DataView)?.Table; }
 
-    private DataView BoundView()
+    private DataView BoundView() { object d = BoundData(); return d as DataView ?? (d is DataTable t ? new DataView(t) : null); }
+
+    // The bound DataView or DataTable; BoundTable (drop-down look-ups, per cell) needs no DataView of its own.
+    private object BoundData()
     {
         object src = (currentLayout != null ? currentLayout.EffectiveDataSource : null) ?? dataSource;
         string member = currentLayout != null ? currentLayout.EffectiveDataMember : null;
         if (string.IsNullOrEmpty(member)) member = rootTable.DataMember;
         if (string.IsNullOrEmpty(member)) member = dataMember;
-        if (src is DataView) return (DataView)src;
-        if (src is DataTable) return new DataView((DataTable)src);
+        if (src is DataView || src is DataTable) return src;
         var ds = src as DataSet;
         if (ds == null) return null;
-        DataTable t = string.IsNullOrEmpty(member) ? (ds.Tables.Count > 0 ? ds.Tables[0] : null)
+        return string.IsNullOrEmpty(member) ? (ds.Tables.Count > 0 ? ds.Tables[0] : null)
             : ds.Tables.Contains(member) ? ds.Tables[member] : null;
-        return t != null ? new DataView(t) : null;
     }
 
     private static void EnsureColumns(GridEXTable t, DataTable data)
