@@ -119,8 +119,7 @@ namespace Janus.Windows.ExplorerBar
                     button.FlatAppearance.BorderSize = 0;
                     if (ImageList != null && item.ImageIndex >= 0 && item.ImageIndex < ImageList.Images.Count)
                         button.Image = ImageList.Images[item.ImageIndex];
-                    ExplorerBarItem clicked = item;
-                    button.Click += (s, e) => clicked.PerformClick();
+                    button.Click += (s, e) => item.PerformClick();
                     box.Controls.Add(button);
                     y += 26;
                 }

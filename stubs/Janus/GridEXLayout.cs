@@ -30,13 +30,14 @@
 //       Column/Group/SortKey/Filter lines belong to it until "EndTable" (Table lines nest).
 // Example: DataMember=Orders / Column=OrderID / Column=ShipVia; HasValueList=True / Group=OrderDate; Interval=Month
 using System;
-using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Text;
+using Janus.Windows.Common;
+using Janus.Windows.Common.Layouts;
 
 namespace Janus.Windows.GridEX;
 
@@ -57,7 +58,7 @@ public class GridEXLayout
     public object DataSource { get; set; }
     public string DataMember { get; set; }
     [Browsable(false)]
-    public JanusLayoutReferenceCollection LayoutReferences { get; } = new JanusLayoutReferenceCollection();
+    public JanusCollection<JanusLayoutReference> LayoutReferences { get; } = new JanusCollection<JanusLayoutReference>();
 
     public void SetDataBinding(object dataSource, string dataMember)
     {
@@ -88,40 +89,18 @@ public class GridEXLayout
     }
 }
 
-public class JanusLayoutReferenceCollection
+public class GridEXLayoutCollection : JanusCollection<GridEXLayout>
 {
-    private readonly ArrayList items = new ArrayList();
-    public void AddRange(Janus.Windows.Common.Layouts.JanusLayoutReference[] references) { items.AddRange(references); }
-}
-
-public class GridEXLayoutCollection : IEnumerable<GridEXLayout>
-{
-    private readonly List<GridEXLayout> items = new List<GridEXLayout>();
-    private readonly GridEXLayout owner;
     internal GridEX Grid;
 
-    internal GridEXLayoutCollection(GridEXLayout owner) { this.owner = owner; }
-
-    public int Count => items.Count;
-    public GridEXLayout this[int index] => items[index];
-
-    public void Add(GridEXLayout layout)
+    internal GridEXLayoutCollection(GridEXLayout owner)
     {
-        layout.Parent = owner;
-        layout.Grid = Grid;
-        items.Add(layout);
-        GridEX g = Grid ?? (owner != null ? owner.OwnerGrid : null);
-        if (g != null) g.OnLayoutsChanged();
+        ItemAdded = layout => { layout.Parent = owner; layout.Grid = Grid; layout.OwnerGrid?.OnLayoutsChanged(); };
     }
-
-    public void AddRange(GridEXLayout[] layouts) { foreach (var l in layouts) Add(l); }
-
-    public IEnumerator<GridEXLayout> GetEnumerator() { return items.GetEnumerator(); }
-    IEnumerator IEnumerable.GetEnumerator() { return items.GetEnumerator(); }
 
     internal IEnumerable<GridEXLayout> All()
     {
-        foreach (var l in items)
+        foreach (var l in this)
         {
             yield return l;
             foreach (var c in l.ChildLayouts.All()) yield return c;

@@ -8,6 +8,7 @@ using System.Drawing;
 using System.Globalization;
 using System.IO;
 using System.Linq;
+using Janus.Windows.Common;
 
 namespace Janus.Windows.GridEX;
 
@@ -45,7 +46,6 @@ public class GridEXTable
     // Adds a column for each data column no column reads; all visible when the table names none.
     internal void EnsureColumns(DataTable data)
     {
-        if (data == null) return;
         bool none = Columns.Count == 0;
         foreach (DataColumn dc in data.Columns)
         {
@@ -296,19 +296,9 @@ public class GridEXSortKey : GridEXOrderKey
     public GridEXSortKey(GridEXColumn column, SortOrder sortOrder) : base(column, sortOrder) { }
 }
 
-public class GridEXOrderKeyCollection<T> : IEnumerable<T> where T : GridEXOrderKey
+public class GridEXOrderKeyCollection<T> : JanusCollection<T> where T : GridEXOrderKey
 {
-    private readonly List<T> items = new List<T>();
-    private readonly GridEXTable table;
-    internal GridEXOrderKeyCollection(GridEXTable table) { this.table = table; }
-
-    public int Count => items.Count;
-    public T this[int index] => items[index];
-    public int Add(T key) { key.Table = table; items.Add(key); table.Changed(); return items.Count - 1; }
-    public void Remove(T key) { if (items.Remove(key)) table.Changed(); }
-    public void Clear() { items.Clear(); table.Changed(); }
-    public IEnumerator<T> GetEnumerator() { return items.GetEnumerator(); }
-    IEnumerator IEnumerable.GetEnumerator() { return items.GetEnumerator(); }
+    internal GridEXOrderKeyCollection(GridEXTable table) { ItemAdded = key => key.Table = table; Changed = table.Changed; }
 }
 
 // A rule "column operator value": text operators compare the shown text, the others the value
@@ -350,13 +340,9 @@ public class GridEXFormatCondition : GridEXFilterCondition
     public GridEXFormatStyle FormatStyle { get; } = new GridEXFormatStyle();
 }
 
-public class GridEXFormatConditionCollection : System.Collections.ObjectModel.Collection<GridEXFormatCondition>
+public class GridEXFormatConditionCollection : JanusCollection<GridEXFormatCondition>
 {
-    private readonly GridEXTable table;
-    internal GridEXFormatConditionCollection(GridEXTable table) { this.table = table; }
-    protected override void InsertItem(int index, GridEXFormatCondition item) { base.InsertItem(index, item); table.Changed(); }
-    protected override void RemoveItem(int index) { base.RemoveItem(index); table.Changed(); }
-    protected override void ClearItems() { base.ClearItems(); table.Changed(); }
+    internal GridEXFormatConditionCollection(GridEXTable table) { Changed = table.Changed; }
 }
 
 public class GridEXValueListItem

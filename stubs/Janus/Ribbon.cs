@@ -1,22 +1,13 @@
 // Stand-in for the Janus.Windows.Ribbon types (Ribbon, tabs, groups, commands) that the ribbon
 // demo uses; it is not them. Tabs and commands show as plain tool strip buttons.
 using System;
-using System.Collections.ObjectModel;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
+using Janus.Windows.Common;
 
 namespace Janus.Windows.Ribbon
 {
-    public class RibbonCollection<T> : Collection<T>
-    {
-        public void AddRange(T[] items)
-        {
-            foreach (T item in items)
-                Add(item);
-        }
-    }
-
     public delegate void CommandEventHandler(object sender, CommandEventArgs e);
 
     public class CommandEventArgs : EventArgs
@@ -111,7 +102,7 @@ namespace Janus.Windows.Ribbon
 
     public class DropDownCommand : ButtonCommand
     {
-        public RibbonCollection<CommandBase> Commands { get; } = new RibbonCollection<CommandBase>();
+        public JanusCollection<CommandBase> Commands { get; } = new JanusCollection<CommandBase>();
 
         protected override ToolStripItem CreateItem(bool inMenu)
         {
@@ -158,7 +149,7 @@ namespace Janus.Windows.Ribbon
     {
         public string Text { get; set; }
 
-        public RibbonCollection<CommandBase> Commands { get; } = new RibbonCollection<CommandBase>();
+        public JanusCollection<CommandBase> Commands { get; } = new JanusCollection<CommandBase>();
     }
 
     public class RibbonTab
@@ -170,7 +161,7 @@ namespace Janus.Windows.Ribbon
 
         public string Text { get; set; }
 
-        public RibbonCollection<RibbonGroup> Groups { get; } = new RibbonCollection<RibbonGroup>();
+        public JanusCollection<RibbonGroup> Groups { get; } = new JanusCollection<RibbonGroup>();
     }
 
     public class RibbonContextualTab
@@ -181,7 +172,7 @@ namespace Janus.Windows.Ribbon
 
         public string Text { get; set; }
 
-        public RibbonCollection<RibbonTab> Tabs { get; } = new RibbonCollection<RibbonTab>();
+        public JanusCollection<RibbonTab> Tabs { get; } = new JanusCollection<RibbonTab>();
 
         public bool Active
         {
@@ -207,11 +198,11 @@ namespace Janus.Windows.Ribbon
             Controls.Add(tabStrip);
         }
 
-        public RibbonCollection<RibbonTab> Tabs { get; } = new RibbonCollection<RibbonTab>();
+        public JanusCollection<RibbonTab> Tabs { get; } = new JanusCollection<RibbonTab>();
 
-        public RibbonCollection<RibbonContextualTab> ContextualTabs { get; } = new RibbonCollection<RibbonContextualTab>();
+        public JanusCollection<RibbonContextualTab> ContextualTabs { get; } = new JanusCollection<RibbonContextualTab>();
 
-        public RibbonCollection<CommandBase> ApplicationMenuCommands { get; } = new RibbonCollection<CommandBase>();
+        public JanusCollection<CommandBase> ApplicationMenuCommands { get; } = new JanusCollection<CommandBase>();
 
         public RibbonTab SelectedTab
         {
