@@ -33,6 +33,8 @@ Public Class DataControl
             layout.Controls.Add(box)
             mBoxes.Add(box)
         Next
+        ' An empty last row takes the room left below the fields, so the last field's label stays beside its box.
+        layout.RowCount = columns.Length + 1
         Me.Controls.Add(layout)
     End Sub
 

@@ -113,6 +113,10 @@ Public Class DataForm
     Protected Overridable Sub StartEdition()
     End Sub
 
+    ''' <summary>Ends the edits of the form's own parts before OK saves; an exception refuses the save with its message.</summary>
+    Protected Overridable Sub EndEdition()
+    End Sub
+
     ''' <summary>Opens the form on a copy of the row; Nothing opens it on a new row.</summary>
     Public Sub Edit(ByVal row As DataRow)
         Dim table As DataTable = mDataSet.Tables(mDataMember)
@@ -191,6 +195,7 @@ Public Class DataForm
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs)
         Try
             mCurrencyManager.EndCurrentEdit()
+            EndEdition()
         Catch ex As Exception
             ShowMessage(ex.Message)
             Return

@@ -4,6 +4,7 @@ Public Class OrderDataForm
 
     Private mLookups As TableLayoutPanel
     Private mLines As DataGridView
+    Private mBlankLine As DataRow
 
     Private Class OrderFields
         Inherits DataControl
@@ -61,6 +62,7 @@ Public Class OrderDataForm
         lines.Columns("Quantity").DefaultValue = 1
         lines.Columns("Discount").DefaultValue = 0.0F
         Dim product As New DataGridViewComboBoxColumn
+        product.CellTemplate = New ProductCell
         product.HeaderText = "Product"
         product.DataPropertyName = "ProductID"
         product.DataSource = NorthwindApp.NorthwindApplication.GetProductList()
@@ -72,20 +74,50 @@ Public Class OrderDataForm
             mLines.Columns.Add(column, column)
             mLines.Columns(column).DataPropertyName = column
         Next
+        ' Mono's grid ends or drops the row it adds to a bound list while adding it, so the form keeps a blank line at the end itself.
+        mLines.AllowUserToAddRows = False
         mLines.DataSource = lines
-        AddHandler mLines.Validated, AddressOf Lines_Validated
+        AddBlankLine()
+        AddHandler lines.ColumnChanged, AddressOf Lines_ColumnChanged
+        AddHandler mLines.Enter, AddressOf AddBlankLine
         AddHandler mLines.CellFormatting, AddressOf Lines_CellFormatting
     End Sub
 
-    ' Leaving the grid, as by a click on OK, ends the edit of its current line.
-    Private Sub Lines_Validated(ByVal sender As Object, ByVal e As EventArgs)
-        If mLines.CurrentRow Is Nothing OrElse mLines.CurrentRow.IsNewRow Then Return
-        Try
-            Me.BindingContext(mLines.DataSource).EndCurrentEdit()
-        Catch ex As Exception
-            ShowMessage(ex.Message)
-        End Try
+    ' The blank line has no product yet, so the lines' key and its rule wait until the order is saved.
+    Private Sub AddBlankLine()
+        If mBlankLine IsNot Nothing Then Return
+        Dim lines As DataTable = Me.DataSet.Order_Details
+        lines.PrimaryKey = Nothing
+        lines.Columns("ProductID").AllowDBNull = True
+        mBlankLine = lines.NewRow()
+        lines.Rows.Add(mBlankLine)
     End Sub
+
+    ' A product chosen in the blank line makes it a line, and a new blank line follows.
+    Private Sub Lines_ColumnChanged(ByVal sender As Object, ByVal e As DataColumnChangeEventArgs)
+        If e.Row Is mBlankLine AndAlso Not e.Row.IsNull("ProductID") Then
+            mBlankLine = Nothing
+            AddBlankLine()
+        End If
+    End Sub
+
+    ' OK ends the edit of the current line and drops the blank line if untouched; the key then refuses a line without a product, or a product twice.
+    Protected Overrides Sub EndEdition()
+        Dim lines As DataTable = Me.DataSet.Order_Details
+        Me.BindingContext(lines).EndCurrentEdit()
+        If mBlankLine IsNot Nothing AndAlso IsBlank(mBlankLine) Then
+            lines.Rows.Remove(mBlankLine)
+            mBlankLine = Nothing
+        End If
+        lines.PrimaryKey = New DataColumn() {lines.Columns("OrderID"), lines.Columns("ProductID")}
+    End Sub
+
+    Private Shared Function IsBlank(ByVal line As DataRow) As Boolean
+        For Each column As DataColumn In line.Table.Columns
+            If Not Object.Equals(line(column), column.DefaultValue) Then Return False
+        Next
+        Return True
+    End Function
 
     ' The product column shows the product's name for its ID.
     Private Sub Lines_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs)
@@ -96,6 +128,21 @@ Public Class OrderDataForm
             e.FormattingApplied = True
         End If
     End Sub
+
+    ' Mono's combo cell neither opens on the line's product nor reads the chosen one back: it would take the shown name for the ID.
+    Private Class ProductCell
+        Inherits DataGridViewComboBoxCell
+
+        Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
+            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+            Dim box As ComboBox = CType(Me.DataGridView.EditingControl, ComboBox)
+            If TypeOf Me.Value Is Integer Then box.SelectedValue = Me.Value Else box.SelectedIndex = -1
+        End Sub
+
+        Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As System.ComponentModel.TypeConverter, ByVal valueTypeConverter As System.ComponentModel.TypeConverter) As Object
+            Return If(CType(Me.DataGridView.EditingControl, ComboBox).SelectedValue, DBNull.Value)
+        End Function
+    End Class
 
     Private Sub AddLookup(ByVal caption As String, ByVal column As String, ByVal list As DataTable, ByVal valueMember As String, ByVal displayMember As String)
         Dim label As New Label

@@ -236,14 +236,27 @@ Public Class DataFormTests
             Dim form = AddNew(Of OrderDataForm)(app, "Orders")
             Choose(form, "EmployeeID", "Nancy Davolio")
             Type(form, "ShipName", "Zed")
+            Dim country = Field(Of Control)(form, "ShipCountry")
+            Assert.Contains(country.Parent.Controls.Cast(Of Control)(), Function(c) c.Text = "Ship Country:" AndAlso c.Top < country.Bottom AndAlso c.Bottom > country.Top)
             Dim lines = Field(Of DataGridView)(form, "gridLines")
-            AddLine(lines, chai, 77)
-            AddLine(lines, chang, 78)
+            EnterLine(lines, "Chai", 77)
+            EnterLine(lines, "Chang", 78)
+            ' A line with no product is refused; the blank line left as it was is not saved.
+            TypeInCell(lines, lines.Rows.Count - 1, 2, "5")
+            Press(form, "btnOK")
+            Assert.Contains("ProductID", Assert.Single(mMessages))
+            Assert.Equal(0, Int("SELECT COUNT(*) FROM Orders WHERE ShipName = 'Zed'"))
+            mMessages.Clear()
+            TypeInCell(lines, lines.Rows.Count - 1, 2, "1")
             Press(form, "btnOK")
             Dim id = Int("SELECT OrderID FROM Orders WHERE ShipName = 'Zed'")
             Assert.True(id > lastID)
             Assert.Equal(2, Int("SELECT EmployeeID FROM Orders WHERE OrderID = " & id))
             Assert.Equal({77, 78}, Ids("SELECT Quantity FROM `Order Details` WHERE OrderID = " & id))
+            app.ChooseView("Orders with Details")
+            app.Grid().ExpandRecords()
+            Dim shown = app.Records("OrdersOrderDetails").Select(Function(r) CType(r.DataRow, DataRowView).Row).Where(Function(r) CInt(r("OrderID")) = id)
+            Assert.Equal({chai, chang}.OrderBy(Function(i) i), shown.Select(Function(r) CInt(r("ProductID"))).OrderBy(Function(i) i))
 
             form = DoubleClick(Of OrderDataForm)(app, "OrderID", id)
             lines = Field(Of DataGridView)(form, "gridLines")
@@ -258,11 +271,22 @@ Public Class DataFormTests
         End Using
     End Sub
 
-    Shared Sub AddLine(lines As DataGridView, product As Integer, quantity As Integer)
-        Dim line As DataRow = CType(lines.DataSource, DataTable).NewRow()
-        line("ProductID") = product
-        line("Quantity") = quantity
-        line.Table.Rows.Add(line)
+    ' As a user enters a line: the product picked from the drop-down of the last, blank row, the quantity typed, then on to the next row.
+    Shared Sub EnterLine(lines As DataGridView, product As String, quantity As Integer)
+        Dim row As Integer = lines.Rows.Count - 1
+        lines.Focus()
+        lines.CurrentCell = lines.Rows(row).Cells(0)
+        lines.BeginEdit(True)
+        Dim box = CType(lines.EditingControl, ComboBox)
+        box.SelectedIndex = box.FindStringExact(product)
+        TypeInCell(lines, row, 2, CStr(quantity))
+        lines.CurrentCell = lines.Rows(row + 1).Cells(0)
+    End Sub
+
+    Shared Sub TypeInCell(lines As DataGridView, row As Integer, column As Integer, text As String)
+        lines.CurrentCell = lines.Rows(row).Cells(column)
+        lines.BeginEdit(True)
+        lines.EditingControl.Text = text
     End Sub
 
     <Fact>
