@@ -149,11 +149,15 @@ Public Class CalendarTimelineTests
   Public Sub NewAppointment_OpensAtSlotOrNow_OkStoresItWithItsDatabaseKey()
     Using app As New RunningApp()
       Dim sched As Schedule = OpenCalendar(app)
-      Dim start As Date = Now.Date.AddMinutes(Now.Hour * 60 + Now.Minute \ 30 * 30)
+      ' New starts at the half hour that holds the time of the click, read before and after it.
+      Dim halfHour As Func(Of Date, Date) = Function(t) t.Date.AddMinutes(t.Hour * 60 + (t.Minute \ 30) * 30)
+      Dim before As Date = Now
       ' Mono's PerformClick does not raise the strip's ItemClicked, which a user's click does.
       Dim strip As ToolStrip = app.Find(Of ToolStrip)("tsCommands")
       GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(strip, {New ToolStripItemClickedEventArgs(strip.Items("tsbNew"))})
-      Assert.Equal({start, start.AddMinutes(30)}, Times(Opened(Of AppointmentsForm)()))
+      Dim offered As Date() = Times(Opened(Of AppointmentsForm)())
+      Assert.Contains(offered(0), {halfHour(before), halfHour(Now)})
+      Assert.Equal(offered(0).AddMinutes(30), offered(1))
       Press(Opened(Of AppointmentsForm)(), "btnCancel")
 
       Dim slot As Date = Today.AddHours(6.5)

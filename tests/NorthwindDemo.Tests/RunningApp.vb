@@ -78,8 +78,11 @@ Friend NotInheritable Class RunningApp
         Return table
     End Function
 
+    ' Every form of the program closes, also one that a failed test left open, so the next test starts afresh.
     Public Sub Dispose() Implements IDisposable.Dispose
-        Form.Close()
+        For Each open As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToArray()
+            open.Close()
+        Next
         Form.Dispose()
     End Sub
 End Class
