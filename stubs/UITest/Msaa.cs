@@ -209,7 +209,7 @@ namespace Microsoft.VisualStudio.TestTools.UITesting.Msaa
             Control hit = null;
             foreach (Form f in Application.OpenForms)
                 if (f.Visible && f.Bounds.Contains(p)) hit = f;
-            for (var c = hit; c != null; c = c.GetChildAtPoint(c.PointToClient(p))) hit = c;
+            for (var c = hit; c != null; c = c.GetChildAtPoint(c.PointToClient(p), GetChildAtPointSkip.Invisible)) hit = c;
             if (hit == null) return null;
             return Element(hit.AccessibilityObject.HitTest(pointX, pointY) ?? hit.AccessibilityObject);
         }
