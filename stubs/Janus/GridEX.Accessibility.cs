@@ -32,6 +32,8 @@ namespace Janus.Windows.GridEX
             public override AccessibleObject GetChild(int index) => index == 0 ? new GridPart(grid, R.Table, -1, -1) : null;
             // The current cell: where keys go, and the parent the editing control reports.
             public override AccessibleObject GetFocused() => grid.CurrentCell == null ? null : new GridPart(grid, R.Cell, grid.CurrentCell.RowIndex, grid.CurrentCell.ColumnIndex);
+            // A point on no header or row of the table is the grid's own.
+            public override AccessibleObject HitTest(int x, int y) => GetChild(0).HitTest(x, y) ?? this;
         }
 
         private sealed class GridPart : AccessibleObject
@@ -104,6 +106,15 @@ namespace Janus.Windows.GridEX
                         : grid.GetCellDisplayRectangle(role == R.PushButton ? -1 : col, role == R.ColumnHeader ? -1 : row, false);
                     return grid.RectangleToScreen(role == R.ButtonDropDown ? new Rectangle(r.Right - 16, r.Top, 16, r.Height) : r);
                 }
+            }
+
+            // The deepest part whose bounds hold the point, as MSAA's hit test answers; the table holds no point of its own.
+            public override AccessibleObject HitTest(int x, int y)
+            {
+                if (!Bounds.Contains(x, y)) return null;
+                for (int i = 0, n = GetChildCount(); i < n; i++)
+                    if (GetChild(i).HitTest(x, y) is AccessibleObject hit) return hit;
+                return role == R.Table ? null : this;
             }
 
             // Selecting a row or cell makes it current, which scrolls it into view.
