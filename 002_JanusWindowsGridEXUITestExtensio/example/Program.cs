@@ -90,6 +90,10 @@ static class Program
         Say("2", "Search Row3: " + Show(row3) + "; Search NoSuchRow: " + Show(Playback.Search(table, Query("Name", "NoSuchRow"))));
         Say("2", "cell " + Show(cell) + " (parent " + Show(gtm.GetParent(cell)) + "), Row0's "
             + Show(gtm.GetElementFromNativeElement(Native(Adapter(row0).Accessible.GetChild(0)))) + ", Category's " + Show(button));
+        int x, y, w, h;
+        cell.GetBoundingRectangle(out x, out y, out w, out h);
+        var atPoint = gtm.GetElementFromPoint(x + w / 2, y + h / 2);
+        Say("2", "element at the middle of Row3's Name cell: " + Show(atPoint) + " (parent " + Show(gtm.GetParent(atPoint)) + ")");
         var editor = Open(cell, gtm, grid.Handle);
         var cellDropDown = Open(button, gtm, grid.Handle);
         Say("2", "cell editor " + Show(editor) + " (parent " + Show(gtm.GetParent(editor)) + "), cell drop-down " + Show(cellDropDown));

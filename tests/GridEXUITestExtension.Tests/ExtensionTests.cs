@@ -74,6 +74,24 @@ namespace GridEXUITestExtension.Tests
         }
 
         [Fact]
+        public void GridManager_GetElementFromPoint_AnswersThePartUnderThePointElseTheGrid()
+        {
+            using (var h = new Host())
+            {
+                var gtm = h.GridManager;
+                Func<Point, string> at = p => { var e = gtm.GetElementFromPoint(p.X, p.Y); return e.GetType().Name + " " + e.Name + " of " + gtm.GetParent(e).Name; };
+                Func<AccessibleObject, string> middle = a => at(a.Bounds.Location + new Size(a.Bounds.Width / 2, a.Bounds.Height / 2));
+                var row0 = Host.Acc(Host.Find(h.Table, "Name", "Row0"));
+                Assert.Equal("GridEXCellElement Name of Row2", middle(Host.Acc(h.Cell(2, "Name"))));
+                Assert.Equal("GridEXColumnHeaderElement Aisle of Table", middle(Host.Acc(h.Table).GetChild(2)));
+                Assert.Equal("GridEXRowElement Row0 of Table", middle(row0));
+                Assert.Equal("GridEXRowExpandElement ExpandButton of Row0", middle(row0.GetChild(0)));
+                var empty = h.Grid.PointToScreen(new Point(h.Grid.ClientSize.Width - 4, h.Grid.ClientSize.Height - 4));
+                Assert.IsType<GridEXElement>(gtm.GetElementFromPoint(empty.X, empty.Y));
+            }
+        }
+
+        [Fact]
         public void GridManager_AsksMsaaForTheParentOfAForeignElementAndSearchesOnlyUnderItsOwn()
         {
             using (var h = new Host())
