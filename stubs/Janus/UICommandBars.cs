@@ -355,14 +355,47 @@ namespace Janus.Windows.UI.CommandBars
                     menu.Items.Add(CommandItems.Create(command, true, false));
                 CommandItems.Sync(menu.Items, CommandStyle.Default, false);
                 strip = menu;
-                menu.Show(control, control.PointToClient(Cursor.Position));
-                while (menu.Visible)
+                // Mono leaves the mouse captured by the control whose MouseUp shows the menu, which
+                // would keep the clicks from the menu's items.
+                control.Capture = false;
+                var loop = new MenuLoop(menu);
+                Application.AddMessageFilter(loop);
+                try
                 {
+                    menu.Show(control, control.PointToClient(Cursor.Position));
+                    while (menu.Visible)
+                    {
+                        Application.DoEvents();
+                        Thread.Sleep(10);
+                    }
                     Application.DoEvents();
-                    Thread.Sleep(10);
                 }
-                Application.DoEvents();
+                finally
+                {
+                    Application.RemoveMessageFilter(loop);
+                }
                 strip = null;
+            }
+        }
+
+        // Mono hands the keys to an open drop-down, and closes it on a click outside, only in its main
+        // message loop, not in the DoEvents loop that Show waits in; this filter does both there. A click
+        // outside closes the menu as Escape does, which also ends the menu's hold on the keyboard.
+        private sealed class MenuLoop : IMessageFilter
+        {
+            private readonly ToolStripDropDown menu;
+
+            public MenuLoop(ToolStripDropDown menu) { this.menu = menu; }
+
+            public bool PreFilterMessage(ref Message m)
+            {
+                bool key = m.Msg >= 0x100 && m.Msg <= 0x108;
+                bool outside = (m.Msg == 0x201 || m.Msg == 0x204 || m.Msg == 0x207) && m.HWnd != menu.Handle;
+                if (!key && !outside) return false;
+                if (outside) m = Message.Create(menu.Handle, 0x100, (IntPtr)Keys.Escape, IntPtr.Zero);
+                m.HWnd = menu.Handle;
+                menu.PreProcessControlMessage(ref m);
+                return true;
             }
         }
 

@@ -64,8 +64,9 @@ Public Class GridViewTests
         Application.DoEvents()
     End Sub
 
-    ' Right-clicks a header and clicks the menu's command; returns the checks and group item text shown.
-    Private Shared Function Menu(app As RunningApp, column As String, key As String) As Dictionary(Of String, Object)
+    ' Right-clicks a header and clicks the menu's command, or sends the menu a key or click instead;
+    ' returns the checks and group item text shown, whether the grid kept the mouse, and whether the menu took the message.
+    Private Shared Function Menu(app As RunningApp, column As String, key As String, Optional dismissal As Integer = 0, Optional wParam As Integer = 0) As Dictionary(Of String, Object)
         Dim grid = app.Grid(), m = Commands(app), shown As New Dictionary(Of String, Object)
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
@@ -74,13 +75,20 @@ Public Class GridViewTests
                 shown(c.Key) = c.IsChecked
             Next
             shown("text") = m.Commands("cmdGroupByThisField").Text
+            shown("captured") = grid.Capture
             ' Alignments are in a submenu; a click there closes the menu too.
             Dim cm = m.ContextMenus(0)
-            Call If(cm.Commands(key), m.Commands("cmdColumnAlignment").Commands(key)).PerformClick()
+            If dismissal = 0 Then
+                Call If(cm.Commands(key), m.Commands("cmdColumnAlignment").Commands(key)).PerformClick()
+            Else
+                shown("taken") = Application.FilterMessage(Message.Create(grid.Handle, dismissal, New IntPtr(wParam), IntPtr.Zero))
+            End If
             cm.Close()
         End Sub
         timer.Start()
         Dim header = grid.GetCellDisplayRectangle(grid.Columns(column).Index, -1, False)
+        ' The mouse button pressed on the header gives the grid the mouse until the button is released.
+        grid.Capture = True
         Raise(grid, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, header.X + 5, header.Bottom - 5, 0))
         Return shown
     End Function
@@ -94,8 +102,13 @@ Public Class GridViewTests
         Using app As New RunningApp()
             app.ChooseFolder("Customers")
             Dim grid = app.Grid(), table = grid.RootTable
-            Menu(app, "ContactName", "cmdSortDescending")
+            Assert.False(Menu(app, "ContactName", "cmdSortDescending")("captured"))
             Assert.Equal("ContactName Descending|Country", Keys(table))
+            ' Escape or a click outside closes the menu with no command.
+            For Each dismiss In {({&H100, 27}), ({&H201, 0})}
+                Assert.True(Menu(app, "ContactName", Nothing, dismiss(0), dismiss(1))("taken"))
+                Assert.Equal("ContactName Descending|Country", Keys(table))
+            Next
             Assert.True(Menu(app, "ContactName", "cmdSortAscending")("cmdSortDescending"))
             Dim shown = Menu(app, "Country", "cmdSortDescending")
             Assert.Equal({"Don't &Group By This Field", True}, {shown("text"), shown("cmdGroupByBox")})
