@@ -42,7 +42,12 @@ Public Class ScheduleView
         Me.Controls.Add(Me.Schedule)
         Me.Controls.Add(Me.TopRebar1)
         Me.Name = "ScheduleView"
+        AddHandler Me.Schedule.SelectionChanged, AddressOf Me.Schedule_SelectionChanged
         Me.ResumeLayout(False)
+    End Sub
+
+    Private Sub Schedule_SelectionChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Me.OnCurrentItemChanged(EventArgs.Empty)
     End Sub
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

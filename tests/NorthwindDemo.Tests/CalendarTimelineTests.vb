@@ -187,7 +187,15 @@ Public Class CalendarTimelineTests
           Ctl(Of RadioButton)(d, "rbSeries").Checked = choice = "series"
           Press(d, If(choice = "cancel", "btnCancel", "btnOK"))
         End Sub)
-        sched.PerformAppointmentDoubleClick(occ)
+        If choice = "series" Then
+          ' The toolbar's Edit, which selecting the occurrence enables, asks as a double-click does.
+          sched.PerformAppointmentClick(occ)
+          Dim strip As ToolStrip = app.Find(Of ToolStrip)("tsCommands")
+          Assert.True(strip.Items("tsbEdit").Enabled)
+          GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(strip, {New ToolStripItemClickedEventArgs(strip.Items("tsbEdit"))})
+        Else
+          sched.PerformAppointmentDoubleClick(occ)
+        End If
         Return Opened(Of AppointmentsForm)()
       End Function
       Assert.Null(choose("cancel"))
