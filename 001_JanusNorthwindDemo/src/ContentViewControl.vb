@@ -34,6 +34,8 @@ Public Class ContentViewControl
         Set(ByVal value As FolderView)
             mFolderView = value
             OnFolderViewChanged()
+            ' The view shown anew, as after a save, may show its current item with other values.
+            OnCurrentItemChanged(EventArgs.Empty)
         End Set
     End Property
 

@@ -139,6 +139,8 @@ Public Class MainForm
                 Exit For
             End If
         Next
+        ' The row's values are read again, as a save may have changed them.
+        cm.Refresh()
     End Sub
 
     Private Sub EnableCommands()

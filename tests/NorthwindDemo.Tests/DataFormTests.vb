@@ -99,6 +99,8 @@ Public Class DataFormTests
         Dim grid As GridEX = app.Grid()
         Dim record = app.Records().First(Function(r) Object.Equals(r.Cells(column).Value, value))
         grid.CurrentCell = grid.Rows(record.RowIndex).Cells(0)
+        ' The first click of the two, on the current cell, begins editing it.
+        grid.BeginEdit(True)
         Dim cell = grid.GetCellDisplayRectangle(0, record.RowIndex, False)
         Cursor.Position = grid.PointToScreen(New Drawing.Point(cell.X + 5, cell.Y + 5))
         Invoke(grid, "OnDoubleClick", EventArgs.Empty)
@@ -128,6 +130,8 @@ Public Class DataFormTests
             Type(form, "CompanyName", "Zed Renamed")
             Press(form, "btnOK")
             Assert.Equal("Zed Renamed", Scalar("SELECT CompanyName FROM Customers WHERE CustomerID = 'ZZONE'"))
+            ' The preview below the grid shows the saved values.
+            Assert.Equal("Zed Renamed", app.All(Of CustomerDataControl)().Single().Controls.Find("CompanyName", True)(0).Text)
 
             form = DoubleClick(Of CustomerDataForm)(app, "CustomerID", "ZZONE")
             Type(form, "CompanyName", "Not Saved")
