@@ -132,6 +132,9 @@ Public Class DataForm
             mEditMode = DataFormEditMode.Edit
             table.ImportRow(row)
             mCurrencyManager.Position = mCurrencyManager.Count - 1
+            ' As on a new row, the edits wait for OK, where the table's rules see them; a field
+            ' cleared and left would otherwise be refused at once and keep the focus.
+            Me.DataRowView.BeginEdit()
         End If
         btnDelete.Enabled = mEditMode = DataFormEditMode.Edit
         StartEdition()

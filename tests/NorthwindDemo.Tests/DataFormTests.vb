@@ -333,6 +333,14 @@ Public Class DataFormTests
             Type(form, "CompanyName", "Zed Required")
             Press(form, "btnOK")
             Assert.Equal("Zed", Scalar("SELECT ContactName FROM Customers WHERE CustomerID = 'ZZREQ'"))
+
+            ' A saved record's required field cleared: OK gives the same message, Cancel closes.
+            form = DoubleClick(Of CustomerDataForm)(app, "CustomerID", "ZZREQ")
+            Type(form, "CustomerID", "")
+            Press(form, "btnOK")
+            Assert.Contains("CustomerID", mMessages(2))
+            Press(form, "btnCancel")
+            Assert.False(form.Visible)
         End Using
     End Sub
 End Class
