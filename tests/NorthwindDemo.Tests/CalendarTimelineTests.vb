@@ -152,9 +152,7 @@ Public Class CalendarTimelineTests
       ' New starts at the half hour that holds the time of the click, read before and after it.
       Dim halfHour As Func(Of Date, Date) = Function(t) t.Date.AddMinutes(t.Hour * 60 + (t.Minute \ 30) * 30)
       Dim before As Date = Now
-      ' Mono's PerformClick does not raise the strip's ItemClicked, which a user's click does.
-      Dim strip As ToolStrip = app.Find(Of ToolStrip)("tsCommands")
-      GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(strip, {New ToolStripItemClickedEventArgs(strip.Items("tsbNew"))})
+      app.Command("tsbNew")
       Dim offered As Date() = Times(Opened(Of AppointmentsForm)())
       Assert.Contains(offered(0), {halfHour(before), halfHour(Now)})
       Assert.Equal(offered(0).AddMinutes(30), offered(1))
@@ -190,9 +188,8 @@ Public Class CalendarTimelineTests
         If choice = "series" Then
           ' The toolbar's Edit, which selecting the occurrence enables, asks as a double-click does.
           sched.PerformAppointmentClick(occ)
-          Dim strip As ToolStrip = app.Find(Of ToolStrip)("tsCommands")
-          Assert.True(strip.Items("tsbEdit").Enabled)
-          GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(strip, {New ToolStripItemClickedEventArgs(strip.Items("tsbEdit"))})
+          Assert.True(app.Find(Of ToolStrip)("tsCommands").Items("tsbEdit").Enabled)
+          app.Command("tsbEdit")
         Else
           sched.PerformAppointmentDoubleClick(occ)
         End If

@@ -23,13 +23,6 @@ Public Class DataFormTests
         Next
     End Sub
 
-    Private Shared Sub Command(app As RunningApp, name As String)
-        ' Mono's PerformClick does not raise the strip's ItemClicked, which a user's click does.
-        Dim strip As ToolStrip = app.Find(Of ToolStrip)("tsCommands")
-        Invoke(strip, "OnItemClicked", New ToolStripItemClickedEventArgs(strip.Items(name)))
-        Application.DoEvents()
-    End Sub
-
     Shared Sub Invoke(target As Control, method As String, e As EventArgs)
         target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {e})
     End Sub
@@ -111,7 +104,7 @@ Public Class DataFormTests
     ' Opens the folder and, by its New command, the record form T of a new record.
     Private Shared Function AddNew(Of T As DataForm)(app As RunningApp, folder As String) As T
         app.ChooseFolder(folder)
-        Command(app, "tsbNew")
+        app.Command("tsbNew")
         Return Opened(Of T)()
     End Function
 
@@ -301,7 +294,7 @@ Public Class DataFormTests
             app.ChooseFolder("Customers")
             app.ChooseView("Directory")
             SelectCustomers(app, "ZZDA", "ZZDB")
-            Command(app, "tsbDelete")
+            app.Command("tsbDelete")
             Assert.Equal(0, Int("SELECT COUNT(*) FROM Customers WHERE CustomerID IN ('ZZDA', 'ZZDB')"))
             Assert.False(Shown(app, "CustomerID", "ZZDA") OrElse Shown(app, "CustomerID", "ZZDB"))
             Assert.Empty(mMessages)
@@ -311,7 +304,7 @@ Public Class DataFormTests
             Assert.False(Shown(app, "CustomerID", "ZZDC"))
 
             SelectCustomers(app, used)
-            Command(app, "tsbDelete")
+            app.Command("tsbDelete")
             Assert.Contains("foreign key", Assert.Single(mMessages))
             Assert.Equal(1, Int("SELECT COUNT(*) FROM Customers WHERE CustomerID = '" & used & "'"))
             Assert.True(Shown(app, "CustomerID", used))

@@ -190,9 +190,6 @@ Public Class GridViewTests
     <Fact>
     Public Sub Print_ShowsPrinterError_PreviewShowsRows_GridAndTimeline()
         Using app As New RunningApp()
-            Dim commands = app.Find(Of ToolStrip)("tsCommands")
-            ' Mono's PerformClick skips the strip's ItemClicked, which a user's click raises.
-            Dim click = Sub(item As String) Raise(commands, "OnItemClicked", New ToolStripItemClickedEventArgs(commands.Items(item)))
             For Each view In {"Order List", "Timeline By Employee-Customer"}
                 app.ChooseFolder("Orders")
                 app.ChooseView(view)
@@ -201,9 +198,9 @@ Public Class GridViewTests
                     caption = box.Text
                     box.Close()
                 End Sub)
-                click("tsbPrint")
+                app.Command("tsbPrint")
                 Assert.Equal(NorthwindApp.MessageCaption, caption)
-                click("tsbPrintPreview")
+                app.Command("tsbPrintPreview")
                 Dim preview = Application.OpenForms.OfType(Of frmPrintPreview).Single()
                 Dim page As Bitmap = Ctl(Of PictureBox)(preview, "picPage").Image
                 Assert.InRange(Enumerable.Range(0, 8000).Count(Function(i) page.GetPixel(100 + i Mod 200 * 3, 130 + i \ 200 * 3).R < 128), 100, 8000)

@@ -53,6 +53,13 @@ Friend NotInheritable Class RunningApp
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Clicks a command of the toolbar: Mono's PerformClick does not raise the strip's ItemClicked, which a user's click does.</summary>
+    Public Sub Command(ByVal name As String)
+        Dim strip As ToolStrip = Find(Of ToolStrip)("tsCommands")
+        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(strip, {New ToolStripItemClickedEventArgs(strip.Items(name))})
+        Application.DoEvents()
+    End Sub
+
     Public Function Grid() As GridEX
         Return Find(Of GridEX)("GridEX")
     End Function
