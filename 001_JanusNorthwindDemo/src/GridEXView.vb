@@ -61,7 +61,7 @@ Public Class GridEXView
     Private Sub AddViews(ByVal layouts As GridEXLayoutCollection, ByVal list As ArrayList)
         Dim layout As GridEXLayout
         For Each layout In layouts
-            If layout.Tag IsNot "NOSHOW" Then
+            If Not "NOSHOW".Equals(layout.Tag) Then
                 list.Add(layout)
             End If
             ' Child layouts are walked even when their parent is skipped, so skipping a parent

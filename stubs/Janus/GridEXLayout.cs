@@ -333,11 +333,12 @@ internal static class LayoutText
             GridEXLayout l = grid.FindLayout(f["Layout"]);
             if (l == null)
             {
-                l = new GridEXLayout { Key = f["Layout"], Tag = f["Tag"].Length == 0 ? null : string.Intern(f["Tag"]) };
+                l = new GridEXLayout { Key = f["Layout"] };
                 GridEXLayout p = f["Parent"].Length > 0 ? grid.FindLayout(f["Parent"]) : null;
                 if (p != null) p.ChildLayouts.Add(l); else grid.Layouts.Add(l);
             }
             l.Description = f["Description"];
+            l.Tag = f["Tag"].Length == 0 ? null : f["Tag"];
             l.LayoutString = text;
             if (Bool(f["Current"])) current = l;
         }

@@ -223,6 +223,8 @@ Public Class GridViewTests
             NorthwindApp.SaveSettings()
             Using app As New RunningApp()
                 app.ChooseFolder("Customers")
+                ' The layout tagged NOSHOW stays out of the views when its tag is read back from the saved layout.
+                Assert.Equal({"By Country", "Address Cards", "Directory", "By Contact Category"}, app.Views)
                 app.ChooseView("Directory")
                 Dim table = app.Grid().RootTable, rule = table.FormatConditions.Single()
                 Assert.Equal("City Descending|Country", Keys(table))
