@@ -84,6 +84,11 @@ Public Class OrdersDataProvider
 			Return True
 		End If
 
+		' The changes are saved first, from a copy whose rows DetailsAdapter_RowUpdated accepts or
+		' rejects as they are sent, so the loaded rows below take them, deletions included, only
+		' once the save has succeeded.
+		Me.OrderDetailsTableAdapter1.Update(dt.Copy())
+
 		If Me.mDetailsLoaded Then
                For Each r As DataRow In dt.Rows
                    If r.RowState = DataRowState.Deleted Then
@@ -105,10 +110,6 @@ Public Class OrdersDataProvider
                Next
            End If
 
-           ' Saves the copy; DetailsAdapter_RowUpdated accepts or rejects each of its rows as it
-           ' is sent.
-           Me.OrderDetailsTableAdapter1.Update(dt)
-
 		Return True
 	End Function
 
@@ -129,11 +130,14 @@ Public Class OrdersDataProvider
 					If mIncludeDetails Then
 						LoadOrderDetails()
 					Else
-						' Pending changes are saved first; line items are cleared only if that
-						' save succeeds, so unsaved edits are kept on failure.
+						' Pending changes, the line items' too, are saved first; line items are
+						' cleared and left out only if that save succeeds, so on failure they stay
+						' loaded and included, and a later save sends their edits.
+						mIncludeDetails = True
 						If Update() Then
 							DataSet.Order_Details.Clear()
 							mDetailsLoaded = False
+							mIncludeDetails = False
 						End If
 					End If
 				End If

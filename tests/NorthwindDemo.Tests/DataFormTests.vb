@@ -265,6 +265,19 @@ Public Class DataFormTests
             Press(form, "btnOK")
             Assert.Equal({79}, Ids("SELECT Quantity FROM `Order Details` WHERE OrderID = " & id))
             Assert.Empty(mMessages)
+
+            ' The line deleted meanwhile by another user: the save is refused, and the view keeps the line as it was saved.
+            form = DoubleClick(Of OrderDataForm)(app, "OrderID", id)
+            lines = Field(Of DataGridView)(form, "gridLines")
+            RunningApp.Query("DELETE FROM `Order Details` WHERE OrderID = " & id)
+            lines.Focus()
+            lines.CurrentCell = lines.Rows(0).Cells(2)
+            CType(lines.Rows(0).DataBoundItem, DataRowView)("Quantity") = 80
+            Press(form, "btnOK")
+            Assert.Single(mMessages)
+            Press(form, "btnCancel")
+            app.Grid().ExpandRecords()
+            Assert.Equal({79}, app.Records("OrdersOrderDetails").Select(Function(r) CType(r.DataRow, DataRowView).Row).Where(Function(r) CInt(r("OrderID")) = id).Select(Function(r) CInt(r("Quantity"))))
         End Using
     End Sub
 
