@@ -37,7 +37,7 @@ Partial Public Class EmployeesGridEXView
         Dim dtCountries As New DataView(NorthwindApplication.GetCountriesTable())
         gridEX.RootTable.Columns("Country").HasValueList = True
         gridEX.RootTable.Columns("Country").EditType = Janus.Windows.GridEX.EditType.Combo
-        gridEX.RootTable.Columns("Country").ColumnType = Janus.Windows.GridEX.ColumnType.Text
+        gridEX.RootTable.Columns("Country").ColumnType = Janus.Windows.GridEX.ColumnType.ImageAndText
         ' Flags show at 19 by 13 pixels, magenta drawn transparent.
         gridEX.RootTable.Columns("Country").ValueList.PopulateValueList(dtCountries, "Country", "Country", "Flag", Color.Magenta, New Size(19, 13))
     End Sub
