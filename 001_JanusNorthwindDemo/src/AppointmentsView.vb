@@ -69,6 +69,8 @@ Partial Public Class AppointmentsView
             If appointment.IsRecurring Then
                 Dim roDialog As RecurrenceOptionDialog = New RecurrenceOptionDialog
                 roDialog.ShowRecurrenceOptionDialog(appointment.Text, False)
+                ' A form shown with ShowDialog is not disposed when it closes; its answers stay readable.
+                roDialog.Dispose()
                 If roDialog.DialogResult <> DialogResult.OK Then Return
                 If roDialog.ApplyToTheSeries Then
                     ' A series edit opens the master appointment with the master's start and
