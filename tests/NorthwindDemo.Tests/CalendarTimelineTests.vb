@@ -180,6 +180,7 @@ Public Class CalendarTimelineTests
       ' The last day of a daily series (Lunch), which is not its first.
       Dim occ As ScheduleAppointment = sched.VisibleAppointments.Last(Function(a) a.IsRecurring)
       Dim master As ScheduleAppointment = occ.MasterAppointment
+      Dim pattern As Object = Rows("SELECT RecurrencePattern FROM Appointments WHERE AppointmentID = " & master.GetValue("AppointmentID"))(0)(0)
       Dim choose As Func(Of String, AppointmentsForm) = Function(choice)
         WhenOpen(Of RecurrenceOptionDialog)(Sub(d)
           Ctl(Of RadioButton)(d, "rbSeries").Checked = choice = "series"
@@ -215,6 +216,8 @@ Public Class CalendarTimelineTests
       sched.PerformAppointmentDoubleClick(moved)
       Press(Opened(Of AppointmentsForm)(), "btnDelete")
       Assert.Empty(Rows("SELECT * FROM Appointments WHERE Subject = '" & subj & "'"))
+      ' The series gets its moved occurrence back, so a later run finds the same days.
+      RunningApp.Query("UPDATE Appointments SET RecurrencePattern = ? WHERE AppointmentID = ?", pattern, master.GetValue("AppointmentID"))
     End Using
   End Sub
 

@@ -77,9 +77,12 @@ Friend NotInheritable Class RunningApp
         End Get
     End Property
 
-    Public Shared Function Query(ByVal sql As String) As DataTable
+    Public Shared Function Query(ByVal sql As String, ParamArray values() As Object) As DataTable
         Dim table As New DataTable
         Using adapter As New Odbc.OdbcDataAdapter(sql, ConnectionString)
+            For Each value As Object In values
+                adapter.SelectCommand.Parameters.AddWithValue("?", value)
+            Next
             adapter.Fill(table)
         End Using
         Return table
