@@ -299,6 +299,7 @@ namespace Janus.Windows.GridEX.UITestExtension
         /// </summary>
         internal UITechnologyElement GetElement(IUITechnologyElement innerElement)
         {
+            if (innerElement == null) return null;
 
             if (Utilities.IsGridEXEdit(innerElement.WindowHandle))
             {

@@ -57,7 +57,12 @@ namespace GridEXUITestExtension.Tests
                 Assert.IsType<GridEXElement>(gtm.GetElementFromWindowHandle(h.Grid.Handle));
                 var table = h.Table;
                 Assert.IsType<GridEXTableElement>(table);
-                Assert.IsType<GridEXColumnHeaderElement>(gtm.GetElementFromNativeElement(Host.Native(Host.Acc(table).GetChild(0))));
+                var parts = Host.Acc(table);
+                var first = gtm.GetElementFromNativeElement(Host.Native(parts.GetChild(0)));
+                Assert.IsType<GridEXColumnHeaderElement>(first);
+                Assert.Null(gtm.GetPreviousSibling(first));
+                Assert.Equal("Name", gtm.GetNextSibling(first).Name);
+                Assert.Null(gtm.GetNextSibling(gtm.GetElementFromNativeElement(Host.Native(parts.GetChild(parts.GetChildCount() - 1)))));
                 var row3 = Playback.Search(table, new AndCondition(new PropertyCondition("Name", "Row3"), new PropertyCondition("ControlType", "Row")));
                 Assert.Equal("GridEXRowElement Row3", row3.GetType().Name + " " + row3.Name);
                 Assert.Null(Host.Find(table, "Name", "NoSuchRow"));
