@@ -190,6 +190,7 @@ namespace Janus.Windows.GridEX.UITestExtension
 
             }
 
+            en.Reset();
             return en;
         }
 

@@ -136,7 +136,11 @@ namespace GridEXUITestExtension.Tests
                 Assert.IsType<EditInnerTextBoxElement>(inner);
                 Assert.Same(edit, etm.GetParent(inner));
                 Assert.Same(button, Host.Find(edit, "ControlType", "Button"));
-                Assert.Same(combo, Host.Find((UITechnologyElement)etm.ConvertToThisTechnology(msaa.GetElementFromWindowHandle(h.Combo.Handle), out level), "ControlType", "ComboBox"));
+                var comboBox = (UITechnologyElement)etm.ConvertToThisTechnology(msaa.GetElementFromWindowHandle(h.Combo.Handle), out level);
+                Assert.Same(combo, Host.Find(comboBox, "ControlType", "ComboBox"));
+                var children = etm.GetChildren(comboBox, null);
+                Assert.True(children.MoveNext());
+                Assert.Equal("ComboBox", ((IUITechnologyElement)children.Current).ControlTypeName);
                 Assert.Null(Host.Find(box, "ControlType", "List"));
                 Assert.IsNotType<JanusEditElement>(etm.GetElementFromWindowHandle(h.Form.Handle));
             }
