@@ -245,7 +245,7 @@ namespace Janus.Windows.GridEX.UITestExtension
             if (qCtrlType != null && string.Equals(qCtrlType, "Row", StringComparison.OrdinalIgnoreCase))
             {
                 string posPattern = "Row[0-9][0-9]*";
-                Match m = Regex.Match(name, posPattern);
+                Match m = Regex.Match(name + "", posPattern);
                 if (m.Success && string.Equals(m.Value, name, StringComparison.OrdinalIgnoreCase))
                 {
                   

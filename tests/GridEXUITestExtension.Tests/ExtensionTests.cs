@@ -66,6 +66,7 @@ namespace GridEXUITestExtension.Tests
                 var row3 = Playback.Search(table, new AndCondition(new PropertyCondition("Name", "Row3"), new PropertyCondition("ControlType", "Row")));
                 Assert.Equal("GridEXRowElement Row3", row3.GetType().Name + " " + row3.Name);
                 Assert.Null(Host.Find(table, "Name", "NoSuchRow"));
+                Assert.Null(Host.Find(table, "ControlType", "Row"));
                 var row0 = Host.Find(table, "Name", "Row0");
                 Assert.IsType<GridEXRowExpandElement>(gtm.GetElementFromNativeElement(Host.Native(Host.Acc(row0).GetChild(0))));
                 var cell = Host.Find(row3, "Name", "Category");
