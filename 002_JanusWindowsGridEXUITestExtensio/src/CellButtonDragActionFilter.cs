@@ -115,8 +115,8 @@ namespace Janus.Windows.GridEX.UITestExtension
                                 cellDropDown.CellOwner.Value));
                         }
                     }
-                    // Only the drag-drop branch reports a change; the plain drag branch below
-                    // swaps in a click but still returns false.
+                    // The drag-drop branch reports a change, as does the plain drag branch below,
+                    // which swaps in a click.
                     return true;
                 }
                 // Try Handle Drag Action
@@ -131,6 +131,7 @@ namespace Janus.Windows.GridEX.UITestExtension
                     mouseAction.UIElement = dragAction.UIElement;
 
                     actionStack.Push(mouseAction);
+                    return true;
                 }
             }
             return false;
