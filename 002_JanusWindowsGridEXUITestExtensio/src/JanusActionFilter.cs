@@ -89,12 +89,12 @@ namespace Janus.Windows.GridEX.UITestExtension
                 CellDropDownElement comboDropDown = obj.UIElement as CellDropDownElement;
                 if (comboDropDown != null)
                 {
-                    // A drop-down with no owning cell is discarded and then falls through to the
-                    // checks below, which it cannot match.
+                    // A drop-down with no owning cell is discarded, and that change is reported.
                     cell = comboDropDown.CellOwner;
                     if (cell == null)
                     {
                         actionStack.Pop();
+                        return true;
                     }
                     else
                     {
