@@ -347,9 +347,9 @@ namespace Janus.Windows.GridEX.UITestExtension
     public override bool Equals(IUITechnologyElement element)
     {
       JanusTechnologyElement technologyElement = element as JanusTechnologyElement;
-      // Equality needs the same Name and equal parents. ControlTypeName is left out here although
-      // the hash uses it, so the hash is stricter than equality.
-      if (technologyElement != null && this.Name == technologyElement.Name)
+      // Equality needs the same Name and ControlTypeName, as the query and the hash use, and equal
+      // parents.
+      if (technologyElement != null && this.Name == technologyElement.Name && this.ControlTypeName == technologyElement.ControlTypeName)
         return this.TechnologyManager.GetParent((IUITechnologyElement) this).Equals(technologyElement.TechnologyManager.GetParent((IUITechnologyElement) technologyElement));
       return false;
     }
