@@ -57,10 +57,16 @@ namespace GridEXUITestExtension.Tests
                 Assert.IsType<GridEXElement>(gtm.GetElementFromWindowHandle(h.Grid.Handle));
                 var table = h.Table;
                 Assert.IsType<GridEXTableElement>(table);
-                Assert.IsType<GridEXColumnHeaderElement>(gtm.GetElementFromNativeElement(Host.Native(Host.Acc(table).GetChild(0))));
+                var parts = Host.Acc(table);
+                var first = gtm.GetElementFromNativeElement(Host.Native(parts.GetChild(0)));
+                Assert.IsType<GridEXColumnHeaderElement>(first);
+                Assert.Null(gtm.GetPreviousSibling(first));
+                Assert.Equal("Name", gtm.GetNextSibling(first).Name);
+                Assert.Null(gtm.GetNextSibling(gtm.GetElementFromNativeElement(Host.Native(parts.GetChild(parts.GetChildCount() - 1)))));
                 var row3 = Playback.Search(table, new AndCondition(new PropertyCondition("Name", "Row3"), new PropertyCondition("ControlType", "Row")));
                 Assert.Equal("GridEXRowElement Row3", row3.GetType().Name + " " + row3.Name);
                 Assert.Null(Host.Find(table, "Name", "NoSuchRow"));
+                Assert.Null(Host.Find(table, "ControlType", "Row"));
                 var row0 = Host.Find(table, "Name", "Row0");
                 Assert.IsType<GridEXRowExpandElement>(gtm.GetElementFromNativeElement(Host.Native(Host.Acc(row0).GetChild(0))));
                 var cell = Host.Find(row3, "Name", "Category");
@@ -131,7 +137,11 @@ namespace GridEXUITestExtension.Tests
                 Assert.IsType<EditInnerTextBoxElement>(inner);
                 Assert.Same(edit, etm.GetParent(inner));
                 Assert.Same(button, Host.Find(edit, "ControlType", "Button"));
-                Assert.Same(combo, Host.Find((UITechnologyElement)etm.ConvertToThisTechnology(msaa.GetElementFromWindowHandle(h.Combo.Handle), out level), "ControlType", "ComboBox"));
+                var comboBox = (UITechnologyElement)etm.ConvertToThisTechnology(msaa.GetElementFromWindowHandle(h.Combo.Handle), out level);
+                Assert.Same(combo, Host.Find(comboBox, "ControlType", "ComboBox"));
+                var children = etm.GetChildren(comboBox, null);
+                Assert.True(children.MoveNext());
+                Assert.Equal("ComboBox", ((IUITechnologyElement)children.Current).ControlTypeName);
                 Assert.Null(Host.Find(box, "ControlType", "List"));
                 Assert.IsNotType<JanusEditElement>(etm.GetElementFromWindowHandle(h.Form.Handle));
             }
