@@ -359,7 +359,7 @@ namespace RibbonDemo2007
             this.Controls.Add(this.richTextBox1);
             this.Controls.Add(this.ribbon1);
             this.Name = "MainForm";
-            this.Load += new System.EventHandler(this.Form1_Load);
+            this.Load += new System.EventHandler(this.MainForm_Load);
             ((System.ComponentModel.ISupportInitialize)(this.ribbon1)).EndInit();
             this.ResumeLayout(false);
 

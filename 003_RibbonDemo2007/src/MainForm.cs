@@ -657,7 +657,7 @@ namespace RibbonDemo2007
             }
         }
 
-        private void Form1_Load(object sender, EventArgs e)
+        private void MainForm_Load(object sender, EventArgs e)
         {
             // At start-up the contextual tab is matched to the Insert Picture command's
             // designer-set checked state, since no click has run yet.
