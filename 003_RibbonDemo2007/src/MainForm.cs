@@ -350,8 +350,7 @@ namespace RibbonDemo2007
 
                 case "cmdOpen":
                     // Nothing is opened when the dialog is cancelled.
-                    DialogResult result = openFileDialog1.ShowDialog();
-                    if (result == DialogResult.OK)
+                    if (openFileDialog1.ShowDialog() == DialogResult.OK)
                         OpenDocument(openFileDialog1.FileName);
                     break;
                 case "cmdSaveAs":                                        
@@ -544,8 +543,7 @@ namespace RibbonDemo2007
         {
             
             // Paste is enabled only when the clipboard holds data the box can take as plain text.
-            DataFormats.Format myFormat = DataFormats.GetFormat(DataFormats.Text);
-            cmdPaste.Enabled = richTextBox1.CanPaste(myFormat);
+            cmdPaste.Enabled = richTextBox1.CanPaste(DataFormats.GetFormat(DataFormats.Text));
             // Paste Special follows Paste, so both are always enabled or disabled together.
             cmdPasteSpecial.Enabled = cmdPaste.Enabled;
 
@@ -575,8 +573,7 @@ namespace RibbonDemo2007
             // Bullets reflect the paragraph at the selection.
             cmdBullets.Checked = richTextBox1.SelectionBullet;
 
-            Janus.Windows.EditControls.UIComboBox ucbFontSize = cmdFontSize.
-              ComboBox;
+            Janus.Windows.EditControls.UIComboBox ucbFontSize = cmdFontSize.ComboBox;
             // A null SelectionFont means the selection mixes fonts, so the pickers show blank
             // rather than one font that would be wrong for part of the text.
             if (richTextBox1.SelectionFont != null)
@@ -587,8 +584,7 @@ namespace RibbonDemo2007
                 cboFontName.SelectedValue = richTextBox1.SelectionFont
                                              .FontFamily;
                 // The size is stored as a float in points, the type the size handler unboxes.
-                float fontSize = richTextBox1.SelectionFont.SizeInPoints;
-                ucbFontSize.SelectedValue = fontSize;
+                ucbFontSize.SelectedValue = richTextBox1.SelectionFont.SizeInPoints;
                 cmdFontBold.Checked = richTextBox1.SelectionFont.Bold;
                 cmdFontItalic.Checked = richTextBox1.SelectionFont.Italic;
                 cmdFontUnderline.Checked = richTextBox1.SelectionFont.Underline;
@@ -613,10 +609,9 @@ namespace RibbonDemo2007
                 float newSize = (float)cmdFontSize.ComboBox.SelectedValue;
                 // The family and style stay as they were. Only the size changes, measured in
                 // points.
-                Font newFont = new Font(richTextBox1.SelectionFont.FontFamily,
-                                        newSize,
-                                        richTextBox1.SelectionFont.Style);
-                richTextBox1.SelectionFont = newFont;
+                richTextBox1.SelectionFont = new Font(richTextBox1.SelectionFont.FontFamily,
+                                                      newSize,
+                                                      richTextBox1.SelectionFont.Style);
             }
             else
             {
@@ -637,9 +632,8 @@ namespace RibbonDemo2007
                     // The Font constructor throws when the family does not support the current
                     // style, for example a family with no regular face. That is why this call is
                     // guarded.
-                    Font newFont = new Font(ff, richTextBox1.SelectionFont.Size,
-                                        richTextBox1.SelectionFont.Style);
-                    richTextBox1.SelectionFont = newFont;
+                    richTextBox1.SelectionFont = new Font(ff, richTextBox1.SelectionFont.Size,
+                                                          richTextBox1.SelectionFont.Style);
                 }
                 catch (Exception ex)
                 {
