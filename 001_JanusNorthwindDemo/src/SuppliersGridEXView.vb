@@ -32,13 +32,13 @@ Public Class SuppliersGridEXView
     End Sub
 
     Public Overrides Sub Edit()
-        Dim datr As SupplierDataForm
+        Dim form As SupplierDataForm
         For Each item As GridEXSelectedItem In Me.GridEX.SelectedItems
             ' Group headers and other non-record rows have no data row to edit.
             If item.RowType <> RowType.Record Then Continue For
             ' One form opens for each selected record.
-            datr = New SupplierDataForm()
-            datr.Edit(DirectCast(item.GetRow().DataRow, DataRowView).Row)
+            form = New SupplierDataForm()
+            form.Edit(DirectCast(item.GetRow().DataRow, DataRowView).Row)
         Next
     End Sub
 
