@@ -14,10 +14,10 @@ Partial Public Class EmployeesGridEXView
     ''' </summary>
     Protected Overrides Sub OnFolderViewChanged()
         ' LayoutName must match a layout key from the designer, e.g. PreviewRows.
-        Dim view As GridEXLayout = gridEX.FindLayout(Me.FolderView.LayoutName)
+        Dim layout As GridEXLayout = gridEX.FindLayout(Me.FolderView.LayoutName)
 
-        view.SetDataBinding(DataSource, "Employees")
-        gridEX.CurrentLayout = view
+        layout.SetDataBinding(DataSource, "Employees")
+        gridEX.CurrentLayout = layout
 
         FillCountriesValueList()
         'set the datasource for the ReportsTo drop down
