@@ -105,12 +105,12 @@ Partial Public Class AppointmentsView
     End Sub
 
     Private Sub Schedule_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim Date1 As DateTime = Schedule.GetDateAt()
+        Dim clickedDate As DateTime = Schedule.GetDateAt()
         Dim Time As TimeSpan = Schedule.GetTimeAt()
         ' The new appointment lasts one grid interval, e.g. 30 minutes when MinuteInterval is
         ' 30.
         Dim interval As TimeSpan = New TimeSpan(0, Schedule.MinuteInterval, 0)
-        CreateNewAppointment(Date1.Add(Time), interval, Nothing)
+        CreateNewAppointment(clickedDate.Add(Time), interval, Nothing)
 
     End Sub
 
