@@ -149,7 +149,6 @@ Partial Public Class AppointmentsView
         ' Categories 1 to 5 each get their own colours and image; appointments with any other
         ' category keep the default look.
         Dim categoryField As ScheduleField = Schedule.Fields("AppointmentCategoryID")
-        Dim formatStyle As ScheduleFormatStyle = New ScheduleFormatStyle()
         Dim fc As ScheduleFormatCondition = New ScheduleFormatCondition(categoryField, Janus.Windows.Schedule.ConditionOperator.Equal, 1)
         fc.ImageIndex1 = 0
         fc.FormatStyle.BackColor = FromArgb(236, 237, 238)
