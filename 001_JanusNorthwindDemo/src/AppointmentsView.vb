@@ -232,14 +232,14 @@ Public Class SuppliersDataProvider
         If Not productsTable Is Nothing Then
             ' GetChanges returned a copy, so each change is mirrored into the dataset's own
             ' table here, while the copy is what gets sent to the database below.
-            For Each row1 As DataRow In productsTable.Rows
+            For Each rowChange As DataRow In productsTable.Rows
 
-                If row1.RowState = DataRowState.Deleted Then
+                If rowChange.RowState = DataRowState.Deleted Then
                     ' A deleted row can only be read through its original version; reading its
                     ' current values throws.
-                    If row1.HasVersion(DataRowVersion.Original) Then
+                    If rowChange.HasVersion(DataRowVersion.Original) Then
                         Dim productRow As DataRow
-                        productRow = DataSet.Suppliers_Products.FindBySupplierIDProductID(DirectCast(row1("SupplierID", DataRowVersion.Original), Integer), DirectCast(row1("ProductId", DataRowVersion.Original), Integer))
+                        productRow = DataSet.Suppliers_Products.FindBySupplierIDProductID(DirectCast(rowChange("SupplierID", DataRowVersion.Original), Integer), DirectCast(rowChange("ProductId", DataRowVersion.Original), Integer))
                         If Not productRow Is Nothing Then
                             ' Delete followed by AcceptChanges drops the row from the local
                             ' table outright, so no second delete is left pending there.
@@ -251,7 +251,7 @@ Public Class SuppliersDataProvider
                     ' Passing True updates the row with the same primary key, or adds it, and
                     ' marks it unchanged, so it is not saved a second time from the local
                     ' table.
-                    DataSet.Suppliers_Products.LoadDataRow(row1.ItemArray, True)
+                    DataSet.Suppliers_Products.LoadDataRow(rowChange.ItemArray, True)
                 End If
             Next
             SuppliersProductsAdapter.Update(DirectCast(productsTable, NorthwindData.Suppliers_ProductsDataTable))
