@@ -34,12 +34,12 @@ Partial Public Class EmployeesGridEXView
     ''' Fills the countries value list.
     ''' </summary>
     Private Sub FillCountriesValueList()
-        Dim dtCountries As New DataView(NorthwindApplication.GetCountriesTable())
+        Dim dvCountries As New DataView(NorthwindApplication.GetCountriesTable())
         gridEX.RootTable.Columns("Country").HasValueList = True
         gridEX.RootTable.Columns("Country").EditType = Janus.Windows.GridEX.EditType.Combo
         gridEX.RootTable.Columns("Country").ColumnType = Janus.Windows.GridEX.ColumnType.ImageAndText
         ' Flags show at 19 by 13 pixels, magenta drawn transparent.
-        gridEX.RootTable.Columns("Country").ValueList.PopulateValueList(dtCountries, "Country", "Country", "Flag", Color.Magenta, New Size(19, 13))
+        gridEX.RootTable.Columns("Country").ValueList.PopulateValueList(dvCountries, "Country", "Country", "Flag", Color.Magenta, New Size(19, 13))
     End Sub
 
     'Implement the Edit method to show the EmployeeDataForm
