@@ -212,10 +212,10 @@ namespace Janus.Windows.GridEX.UITestExtension
           
                     // Elements this manager created already know their parent, so the
                     // accessibility tree is not walked for them.
-                    JanusTechnologyElementBase myElement = element as JanusTechnologyElementBase;
-                    if (myElement != null)
+                    JanusTechnologyElementBase janusElement = element as JanusTechnologyElementBase;
+                    if (janusElement != null)
                     {
-                        return myElement._parent;
+                        return janusElement._parent;
                     }
 
                     // For foreign elements, the code waits until the element is ready before
@@ -237,12 +237,12 @@ namespace Janus.Windows.GridEX.UITestExtension
         public override object[] Search(object parsedQueryIdCookie, IUITechnologyElement parentElement, int maxDepth)
         {
             // Appending an empty string turns a null cookie into an empty query instead of a null.
-            string qCtrlType = Utilities.GetPropertyValueFromQuery(parsedQueryIdCookie + "", "ControlType");
+            string controlType = Utilities.GetPropertyValueFromQuery(parsedQueryIdCookie + "", "ControlType");
             string name = Utilities.GetPropertyValueFromQuery(parsedQueryIdCookie + "", "Name");
-            int equalPart = -1;
-            // For rows named like "Row12", the number is pulled out, giving equalPart = 12. Every
-            // other query keeps equalPart at -1.
-            if (qCtrlType != null && string.Equals(qCtrlType, "Row", StringComparison.OrdinalIgnoreCase))
+            int rowNumber = -1;
+            // For rows named like "Row12", the number is pulled out, giving rowNumber = 12. Every
+            // other query keeps rowNumber at -1.
+            if (controlType != null && string.Equals(controlType, "Row", StringComparison.OrdinalIgnoreCase))
             {
                 string posPattern = "Row[0-9][0-9]*";
                 Match m = Regex.Match(name + "", posPattern);
@@ -252,10 +252,10 @@ namespace Janus.Windows.GridEX.UITestExtension
                     // Removes the three-character "Row" prefix. The regex match above guarantees
                     // that only digits remain.
                     string numberPart = name.Substring(3); //Row[0-9]+
-                    int numVal = -1;
-                    if (Int32.TryParse(numberPart, out numVal))
+                    int number = -1;
+                    if (Int32.TryParse(numberPart, out number))
                     {
-                        equalPart = numVal;
+                        rowNumber = number;
                     }
                 }
             }
@@ -266,14 +266,14 @@ namespace Janus.Windows.GridEX.UITestExtension
             JanusTechnologyElement janusRoot = parentElement as JanusTechnologyElement;
             if (janusRoot != null)
             {
-                object[] mnativeElement = janusRoot.NativeElement as object[];    
-                if (mnativeElement != null && mnativeElement.Length > 0)
+                object[] nativeElement = janusRoot.NativeElement as object[];    
+                if (nativeElement != null && nativeElement.Length > 0)
                 {
 
-                    Accessibility.IAccessible oleWindow = mnativeElement[0] as Accessibility.IAccessible;
+                    Accessibility.IAccessible oleWindow = nativeElement[0] as Accessibility.IAccessible;
                     if (oleWindow != null)
                     {
-                        Accessibility.IAccessible foundChild = Utilities.FindAccessibleChildrenByName(oleWindow, equalPart, name);
+                        Accessibility.IAccessible foundChild = Utilities.FindAccessibleChildrenByName(oleWindow, rowNumber, name);
                       
                         if (foundChild != null)
                         {
