@@ -287,20 +287,20 @@ namespace Janus.Windows.GridEX.UITestExtension
         {
             // Wrappers created by this extension keep their own parent, so no MSAA walk is needed
             // for them.
-            var element1 = element as JanusTechnologyElementBase;
-            if (element1 != null)
+            var janusElement = element as JanusTechnologyElementBase;
+            if (janusElement != null)
             {
-                return element1._parent;
+                return janusElement._parent;
             }
 
             // The element must be ready before MSAA is asked for its parent.
             element.WaitForReady();
             IUITechnologyElement innerElement = element.GetMSAAElement();
-            IUITechnologyElement val = InnerManager.GetParent(innerElement);
+            IUITechnologyElement msaaParent = InnerManager.GetParent(innerElement);
             // A null parent means the tree root was reached. It is passed back unchanged rather
             // than wrapped.
-            if (val == null) return null;
-            return GetElement(val);
+            if (msaaParent == null) return null;
+            return GetElement(msaaParent);
 
         }
 
@@ -423,21 +423,21 @@ namespace Janus.Windows.GridEX.UITestExtension
 
                 // Native elements are expected as an object array with the IAccessible at index 0.
                 // Any other shape falls through to null.
-                object[] o = element.NativeElement as object[];
+                object[] nativeElement = element.NativeElement as object[];
 
-                if (o != null && o.Length > 0)
+                if (nativeElement != null && nativeElement.Length > 0)
                 {
-                    IAccessible obj = o[0] as IAccessible;
+                    IAccessible accessible = nativeElement[0] as IAccessible;
 
-                    if (obj != null)
+                    if (accessible != null)
                     {
-                        IUITechnologyElement val;
+                        IUITechnologyElement foundElement;
 
                         if (string.Equals(controlType, "EDIT", StringComparison.OrdinalIgnoreCase)) //Search for the INNER Text Box
                         {
                             // The text box may sit one or two Text levels below the edit. The
                             // deepest one found is used.
-                            IAccessible innerControl = Utilities.FindAccessibleChildrenByType(obj, System.Windows.Forms.AccessibleRole.Text);
+                            IAccessible innerControl = Utilities.FindAccessibleChildrenByType(accessible, System.Windows.Forms.AccessibleRole.Text);
                             if (innerControl != null)
                             {
                                 IAccessible innerControl2 = Utilities.FindAccessibleChildrenByType(innerControl, System.Windows.Forms.AccessibleRole.Text);
@@ -447,20 +447,20 @@ namespace Janus.Windows.GridEX.UITestExtension
                                 {
                                     // Child id 0 in the pair refers to the accessible object
                                     // itself, not to one of its simple children.
-                                    val = GetElementFromNativeElement(new object[] { innerControl, 0 });
-                                    if (val != null)
-                                        return new object[] { val };
+                                    foundElement = GetElementFromNativeElement(new object[] { innerControl, 0 });
+                                    if (foundElement != null)
+                                        return new object[] { foundElement };
                                 }
                             }
                         }
                         else if (string.Equals(controlType, Microsoft.VisualStudio.TestTools.UITesting.ControlType.ComboBox.Name, StringComparison.OrdinalIgnoreCase))//Search for the Combo
                         {
-                            IAccessible innerControl = Utilities.FindAccessibleChildrenByType(obj, System.Windows.Forms.AccessibleRole.ComboBox);
+                            IAccessible innerControl = Utilities.FindAccessibleChildrenByType(accessible, System.Windows.Forms.AccessibleRole.ComboBox);
                             if (innerControl != null)
                             {
-                                val = GetElementFromNativeElement(new object[] { innerControl, 0 });
-                                if (val != null)
-                                    return new object[] { val };
+                                foundElement = GetElementFromNativeElement(new object[] { innerControl, 0 });
+                                if (foundElement != null)
+                                    return new object[] { foundElement };
                             }
                         }
                         else if (string.Equals(controlType, Microsoft.VisualStudio.TestTools.UITesting.ControlType.Button.Name, StringComparison.OrdinalIgnoreCase))//Search for Edit Button
@@ -468,17 +468,17 @@ namespace Janus.Windows.GridEX.UITestExtension
                             // The edit button is a sibling of the edit, not its child, so the
                             // search moves up to the parent first. The dynamic call reads
                             // accParent through late-bound COM.
-                            dynamic editContol = obj;
-                            obj = editContol.accParent;
+                            dynamic editControl = accessible;
+                            accessible = editControl.accParent;
 
-                            IAccessible innerControl = Utilities.FindAccessibleChildrenByType(obj, System.Windows.Forms.AccessibleRole.PushButton);
+                            IAccessible innerControl = Utilities.FindAccessibleChildrenByType(accessible, System.Windows.Forms.AccessibleRole.PushButton);
                           
                             
                             if (innerControl != null)
                             {
-                                val = GetElementFromNativeElement(new object[] { innerControl, 0 });
-                                if (val != null)
-                                    return new object[] { val };
+                                foundElement = GetElementFromNativeElement(new object[] { innerControl, 0 });
+                                if (foundElement != null)
+                                    return new object[] { foundElement };
                             }
                         }
 
