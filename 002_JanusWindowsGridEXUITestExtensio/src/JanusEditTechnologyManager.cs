@@ -204,16 +204,16 @@ namespace Janus.Windows.GridEX.UITestExtension
         public override int GetControlSupportLevel(IntPtr windowHandle)
         {
             // This manager claims a window with level 200 only when the MSAA manager also supports
-            // it (level above 1) and the handle is an edit base, its inner control or a combo
+            // it (level above the default) and the handle is an edit base, its inner control or a combo
             // drop-down. For every other window it returns 0, so other managers handle it.
             int result = InnerManager.GetControlSupportLevel(windowHandle);
 
-            if (result > 1)
+            if (result > (int)ControlSupportLevel.DefaultSupport)
             {
                 if (windowHandle.IsEditBase() || windowHandle.IsEditBaseInnerControl() || windowHandle.IsDropDownInCombo())
                     return 200;
             }
-            return 0;
+            return (int)ControlSupportLevel.NoSupport;
         }
 
         /// <summary>
