@@ -81,8 +81,7 @@ namespace Janus.Windows.GridEX.UITestExtension
 
         public override IUITechnologyElement GetElementFromPoint(int pointX, int pointY)
         {
-            IUITechnologyElement element = GetElement(InnerManager.GetElementFromPoint(pointX, pointY));
-            return element;
+            return GetElement(InnerManager.GetElementFromPoint(pointX, pointY));
         }
 
         public override IUITechnologyElement GetElementFromWindowHandle(IntPtr handle)

@@ -234,8 +234,7 @@ namespace Janus.Windows.GridEX.UITestExtension
         /// <returns>The element found.</returns>
         public override IUITechnologyElement GetElementFromPoint(int pointX, int pointY)
         {
-            IUITechnologyElement element = GetElement(InnerManager.GetElementFromPoint(pointX, pointY));
-            return element;
+            return GetElement(InnerManager.GetElementFromPoint(pointX, pointY));
         }
 
         /// <summary>
