@@ -170,8 +170,8 @@ namespace Janus.Windows.GridEX.UITestExtension
             {
                 // Other properties are read through a live accessibility control, not through the
                 // copied one used for property names and descriptors.
-                UITestControl copiedCtrl = Utilities.GetLiveMSAAControl(uiTestControl);
-                return copiedCtrl.GetProperty(propertyName);
+                UITestControl liveMsaaControl = Utilities.GetLiveMSAAControl(uiTestControl);
+                return liveMsaaControl.GetProperty(propertyName);
 
             }
             finally
@@ -212,8 +212,8 @@ namespace Janus.Windows.GridEX.UITestExtension
             isInThisProvider = true;
             try
             {
-                UITestControl copiedCtrl = Utilities.GetLiveMSAAControl(uiTestControl);
-                copiedCtrl.SetProperty(propertyName, propertyValue);
+                UITestControl liveMsaaControl = Utilities.GetLiveMSAAControl(uiTestControl);
+                liveMsaaControl.SetProperty(propertyName, propertyValue);
 
             }
             finally
