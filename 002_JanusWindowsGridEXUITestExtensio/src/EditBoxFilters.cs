@@ -128,15 +128,15 @@ namespace Janus.Windows.GridEX.UITestExtension
                         // edits such as Backspace or a selection replace are captured as the final
                         // string.
                         text = Utilities.GetEditText(edit.WindowHandle);
-                        SetValueAction action2 = new SetValueAction(edit.ParentEdit, text);
+                        SetValueAction setValueAction = new SetValueAction(edit.ParentEdit, text);
                         actionStack.Pop();
-                        actionStack.Push(action2);
+                        actionStack.Push(setValueAction);
                         return true;
                     }
                 }
                 // Clicks inside the inner text box are dropped but reported as unchanged.
-                MouseAction action3 = obj as MouseAction;
-                if (action3 != null)
+                MouseAction mouseAction = obj as MouseAction;
+                if (mouseAction != null)
                 {
                     actionStack.Pop();
                     return false;
@@ -156,21 +156,21 @@ namespace Janus.Windows.GridEX.UITestExtension
                     }
                     else
                     {
-                        MouseAction action4 = obj as MouseAction;
+                        MouseAction mouseAction = obj as MouseAction;
                         // Only a click sets the value; other mouse action types on the drop-down
                         // are left in place.
-                        if (action4 != null && action4.ActionType == MouseActionType.Click)
+                        if (mouseAction != null && mouseAction.ActionType == MouseActionType.Click)
                         {
                             actionStack.Pop();
                             // The wait lets the combo take the chosen item before its value is
                             // read.
                             Playback.Wait(150);
-                            SetValueAction action2 = new SetValueAction(combo, combo.Value);
-                            actionStack.Push(action2);
+                            SetValueAction setValueAction = new SetValueAction(combo, combo.Value);
+                            actionStack.Push(setValueAction);
                             return true;
                         }
-                        DragDropAction action5 = obj as DragDropAction;
-                        if (action5 != null)
+                        DragDropAction dragDropAction = obj as DragDropAction;
+                        if (dragDropAction != null)
                         {
                             actionStack.Pop();
                             return true;
@@ -184,8 +184,8 @@ namespace Janus.Windows.GridEX.UITestExtension
                     {
                         // Dragging the edit box button is discarded, because the value it leads to
                         // is recorded by the other branches.
-                        DragDropAction action5 = obj as DragDropAction;
-                        if (action5 != null)
+                        DragDropAction dragDropAction = obj as DragDropAction;
+                        if (dragDropAction != null)
                         {
                             actionStack.Pop();
                             

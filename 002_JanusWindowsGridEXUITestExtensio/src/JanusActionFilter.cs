@@ -98,19 +98,19 @@ namespace Janus.Windows.GridEX.UITestExtension
                     }
                     else
                     {
-                        MouseAction action4 = obj as MouseAction;
+                        MouseAction mouseAction = obj as MouseAction;
                         // A click in the cell drop-down becomes a value step on the cell,
                         // mirroring how the combo box drop-down is handled.
-                        if (action4 != null && action4.ActionType == MouseActionType.Click)
+                        if (mouseAction != null && mouseAction.ActionType == MouseActionType.Click)
                         {
                             actionStack.Pop();
                             Playback.Wait(150);
-                            SetValueAction action2 = new SetValueAction(cell, cell.Value);
-                            actionStack.Push(action2);
+                            SetValueAction setValueAction = new SetValueAction(cell, cell.Value);
+                            actionStack.Push(setValueAction);
                             return true;
                         }
-                        DragDropAction action5 = obj as DragDropAction;
-                        if (action5 != null)
+                        DragDropAction dragDropAction = obj as DragDropAction;
+                        if (dragDropAction != null)
                         {
                             actionStack.Pop();
                             return true;
@@ -142,8 +142,8 @@ namespace Janus.Windows.GridEX.UITestExtension
                             {
                                 text = "{Null}";
                             }
-                            SetValueAction action2 = new SetValueAction(cell, text);
-                            actionStack.Push(action2);
+                            SetValueAction setValueAction = new SetValueAction(cell, text);
+                            actionStack.Push(setValueAction);
                             return true;
                         }
                     }
@@ -202,11 +202,11 @@ namespace Janus.Windows.GridEX.UITestExtension
                         // The value comes from the cell, not from the keys, so the step holds what
                         // the grid actually accepted.
                         text = cell.Value;
-                        SetValueAction action2 = new SetValueAction(cell, text);
+                        SetValueAction setValueAction = new SetValueAction(cell, text);
                         // After an earlier step was dropped, this removes that value step;
                         // otherwise it removes the key press itself.
                         actionStack.Pop();
-                        actionStack.Push(action2);
+                        actionStack.Push(setValueAction);
                         return true;
                     }
                 } 
