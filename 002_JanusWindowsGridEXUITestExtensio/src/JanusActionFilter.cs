@@ -133,12 +133,11 @@ namespace Janus.Windows.GridEX.UITestExtension
                             string text = "False";
                             // Checked is tested first, so a state carrying both Checked and
                             // Indeterminate records "True".
-                            if ((int)(ssa.States & ControlStates.Checked) == (int)ControlStates.Checked)
+                            if ((ssa.States & ControlStates.Checked) == ControlStates.Checked)
                             {
                                 text = "True";
                             }
-                            else if ((int)(ssa.States & ControlStates.Indeterminate) == (int)ControlStates.Indeterminate ||
-                                (long)(ssa.States & ControlStates.Indeterminate) == (long)ControlStates.Indeterminate)
+                            else if ((ssa.States & ControlStates.Indeterminate) == ControlStates.Indeterminate)
                             {
                                 text = "{Null}";
                             }
