@@ -46,16 +46,16 @@ namespace Janus.Windows.GridEX.UITestExtension
         if (uiTestControl.ControlType != ControlType.ComboBox)
           return propertyNames;
         List<string> stringList = new List<string>();
-        foreach (string str in (IEnumerable<string>) propertyNames)
+        foreach (string str in propertyNames)
           stringList.Add(str);
         stringList.Add("Value");
-        return (ICollection<string>) stringList;
+        return stringList;
       }
       catch (Exception)
       {
         // Any failure while delegating yields null instead of an exception, so callers must handle
         // a missing name list.
-        return (ICollection<string>) null;
+        return null;
       }
       finally
       {
@@ -80,7 +80,7 @@ namespace Janus.Windows.GridEX.UITestExtension
       catch
       {
         // As with names, a failed lookup yields a null descriptor.
-        return (UITestPropertyDescriptor) null;
+        return null;
       }
       finally
       {
@@ -92,7 +92,7 @@ namespace Janus.Windows.GridEX.UITestExtension
     {
       // For a combo, "Value" is read straight from the accessible object in the first slot of the
       // native element array.
-      if (string.Equals(propertyName, "Value", StringComparison.OrdinalIgnoreCase) && (uiTestControl as WinJanusComboBox) != (WinJanusComboBox) null)
+      if (string.Equals(propertyName, "Value", StringComparison.OrdinalIgnoreCase) && (uiTestControl as WinJanusComboBox) != null)
       {
         object[] objArray = uiTestControl.NativeElement as object[];
         // The array must hold at least two entries; with fewer, the read falls through to the
@@ -101,7 +101,7 @@ namespace Janus.Windows.GridEX.UITestExtension
         {
           IAccessible acc = objArray[0] as IAccessible;
           if (acc != null)
-            return acc.accValue[(object) 0] ?? (object) "";
+            return acc.accValue[0] ?? "";
         }
       }
       // Standard UITestControl properties are refused here so the framework answers them itself.
@@ -125,7 +125,7 @@ namespace Janus.Windows.GridEX.UITestExtension
     {
       // Mirrors the read path: a combo "Value" is written through accValue on the same accessible
       // object.
-      if (string.Equals(propertyName, "Value", StringComparison.OrdinalIgnoreCase) && (uiTestControl as WinJanusComboBox) != (WinJanusComboBox) null)
+      if (string.Equals(propertyName, "Value", StringComparison.OrdinalIgnoreCase) && (uiTestControl as WinJanusComboBox) != null)
       {
         object[] objArray = uiTestControl.NativeElement as object[];
         if (objArray != null && objArray.Length > 1)
@@ -135,7 +135,7 @@ namespace Janus.Windows.GridEX.UITestExtension
           {
             // string.Concat turns null into an empty string and any other object into its ToString
             // text.
-            acc.set_accValue((object) 0, string.Concat(propertyValue));
+            acc.set_accValue(0, string.Concat(propertyValue));
             return;
           }
         }
@@ -193,21 +193,21 @@ namespace Janus.Windows.GridEX.UITestExtension
 
     public override string[] GetPredefinedSearchProperties(Type specializedClassType)
     {
-      return (string[]) null;
+      return null;
     }
 
     public override string GetPropertyForAction(UITestControl uiTestControl, UITestAction action)
     {
       // Recorded set-value actions target Text on edits and Value on combos; every other action or
       // control type returns null.
-      if ((action as SetValueAction) != (UITestAction) null)
+      if ((action as SetValueAction) != null)
       {
         if (uiTestControl.ControlType == ControlType.Edit)
           return WinEdit.PropertyNames.Text;
         if (uiTestControl.ControlType == ControlType.ComboBox)
           return WinJanusComboBox.PropertyNames.Value;
       }
-      return (string) null;
+      return null;
     }
 
     public override string[] GetPropertyForControlState(UITestControl uiTestControl, ControlStates uiState, out bool[] stateValues)
@@ -248,24 +248,24 @@ namespace Janus.Windows.GridEX.UITestExtension
     {
       if (JanusEditPropertyProvider.uiTestControlProperties == null)
       {
-        JanusEditPropertyProvider.uiTestControlProperties = new Dictionary<string, string>((IEqualityComparer<string>) StringComparer.OrdinalIgnoreCase);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.BoundingRectangle, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.ClassName, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.ControlType, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.Enabled, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.Exists, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.FriendlyName, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.HasFocus, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.Instance, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.IsTopParent, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.MaxDepth, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.Name, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.NativeElement, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.QueryId, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.TechnologyName, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.TopParent, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.UITechnologyElement, (string) null);
-        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.WindowHandle, (string) null);
+        JanusEditPropertyProvider.uiTestControlProperties = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.BoundingRectangle, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.ClassName, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.ControlType, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.Enabled, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.Exists, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.FriendlyName, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.HasFocus, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.Instance, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.IsTopParent, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.MaxDepth, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.Name, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.NativeElement, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.QueryId, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.TechnologyName, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.TopParent, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.UITechnologyElement, null);
+        JanusEditPropertyProvider.uiTestControlProperties.Add(UITestControl.PropertyNames.WindowHandle, null);
       }
       return JanusEditPropertyProvider.uiTestControlProperties.ContainsKey(propertyName);
     }
