@@ -42,7 +42,7 @@ namespace Janus.Windows.GridEX.UITestExtension
     {
       JanusTechnologyElementBase technologyElementBase = element as JanusTechnologyElementBase;
       if (technologyElementBase != null)
-        return this.InnerElement.Equals((IUITechnologyElement) technologyElementBase.InnerElement);
+        return this.InnerElement.Equals(technologyElementBase.InnerElement);
       return false;
     }
 
@@ -283,11 +283,11 @@ namespace Janus.Windows.GridEX.UITestExtension
       this.technologyManager = technologyManager;
       // SetOption forwards to the inner element, so innerElement must be assigned before these
       // calls.
-      this.SetOption(UITechnologyElementOption.ResizeOnClick, (object) true);
-      this.SetOption(UITechnologyElementOption.ScrollOptions, (object) ScrollOptions.None);
-      this.SetOption(UITechnologyElementOption.ForceRealClick, (object) false);
-      this.SetOption(UITechnologyElementOption.MoveOnClick, (object) false);
-      this.SetOption(UITechnologyElementOption.SynchronizationOptions, (object) UISynchronizationOptions.None);
+      this.SetOption(UITechnologyElementOption.ResizeOnClick, true);
+      this.SetOption(UITechnologyElementOption.ScrollOptions, ScrollOptions.None);
+      this.SetOption(UITechnologyElementOption.ForceRealClick, false);
+      this.SetOption(UITechnologyElementOption.MoveOnClick, false);
+      this.SetOption(UITechnologyElementOption.SynchronizationOptions, UISynchronizationOptions.None);
       // The parent is found through the inner manager. It is wrapped only when this manager rates
       // the parent's window at support level 200; otherwise the raw parent is kept.
       this._parent = ((IJanusTechnologyManager) this.technologyManager).InnerManager.GetParent(innerElement);
@@ -326,7 +326,7 @@ namespace Janus.Windows.GridEX.UITestExtension
         // Built once and cached, so later changes to Name or parent do not alter the query.
         if (this._queryID == null)
         {
-          this._queryID = (IQueryElement) new QueryElement();
+          this._queryID = new QueryElement();
           // Searches only among visible elements and always searches, rather than reusing a cached
           // match.
           this._queryID.SearchConfigurations = new string[2]
@@ -334,11 +334,11 @@ namespace Janus.Windows.GridEX.UITestExtension
             SearchConfiguration.AlwaysSearch,
             SearchConfiguration.VisibleOnly
           };
-          this._queryID.Ancestor = this.TechnologyManager.GetParent((IUITechnologyElement) this);
+          this._queryID.Ancestor = this.TechnologyManager.GetParent(this);
           List<QueryCondition> queryConditionList = new List<QueryCondition>();
-          queryConditionList.Add((QueryCondition) new PropertyCondition("Name", (object) this.Name));
-          queryConditionList.Add((QueryCondition) new PropertyCondition("ControlType", (object) this.ControlTypeName));
-          this._queryID.Condition = (IQueryCondition) new AndCondition(queryConditionList.ToArray());
+          queryConditionList.Add(new PropertyCondition("Name", this.Name));
+          queryConditionList.Add(new PropertyCondition("ControlType", this.ControlTypeName));
+          this._queryID.Condition = new AndCondition(queryConditionList.ToArray());
         }
         return this._queryID;
       }
@@ -350,7 +350,7 @@ namespace Janus.Windows.GridEX.UITestExtension
       // Equality needs the same Name and ControlTypeName, as the query and the hash use, and equal
       // parents.
       if (technologyElement != null && this.Name == technologyElement.Name && this.ControlTypeName == technologyElement.ControlTypeName)
-        return this.TechnologyManager.GetParent((IUITechnologyElement) this).Equals(technologyElement.TechnologyManager.GetParent((IUITechnologyElement) technologyElement));
+        return this.TechnologyManager.GetParent(this).Equals(technologyElement.TechnologyManager.GetParent(technologyElement));
       return false;
     }
 
@@ -375,9 +375,9 @@ namespace Janus.Windows.GridEX.UITestExtension
   public class CellDropDownElement : JanusTechnologyElement
   {
     internal CellDropDownElement(GridEXTechnologyManager technologyManager, IUITechnologyElement innerElement)
-      : base((UITechnologyManager) technologyManager, innerElement)
+      : base(technologyManager, innerElement)
     {
-      this.SetOption(UITechnologyElementOption.ForceRealClick, (object) false);
+      this.SetOption(UITechnologyElementOption.ForceRealClick, false);
     }
 
     internal GridEXCellElement CellOwner
@@ -385,12 +385,12 @@ namespace Janus.Windows.GridEX.UITestExtension
       get
       {
         // The walk starts at this element itself, so a cell element would return itself.
-        for (IUITechnologyElement parent = (IUITechnologyElement) this; parent != null; parent = this.TechnologyManager.GetParent(parent))
+        for (IUITechnologyElement parent = this; parent != null; parent = this.TechnologyManager.GetParent(parent))
         {
           if (parent is GridEXCellElement)
             return parent as GridEXCellElement;
         }
-        return (GridEXCellElement) null;
+        return null;
       }
     }
   }
@@ -398,9 +398,9 @@ namespace Janus.Windows.GridEX.UITestExtension
   public class CellEditorElement : JanusTechnologyElement
   {
     internal CellEditorElement(GridEXTechnologyManager technologyManager, IUITechnologyElement innerElement)
-      : base((UITechnologyManager) technologyManager, innerElement)
+      : base(technologyManager, innerElement)
     {
-      this.SetOption(UITechnologyElementOption.ForceRealClick, (object) false);
+      this.SetOption(UITechnologyElementOption.ForceRealClick, false);
     }
 
     /// <summary>
@@ -411,7 +411,7 @@ namespace Janus.Windows.GridEX.UITestExtension
     {
       get
       {
-        for (IUITechnologyElement parent = (IUITechnologyElement) this; parent != null; parent = this.TechnologyManager.GetParent(parent))
+        for (IUITechnologyElement parent = this; parent != null; parent = this.TechnologyManager.GetParent(parent))
         {
           GridEXCellElement gridExCellElement = parent as GridEXCellElement;
           if (gridExCellElement != null)
@@ -424,7 +424,7 @@ namespace Janus.Windows.GridEX.UITestExtension
             return gridExCellElement;
           }
         }
-        return (GridEXCellElement) null;
+        return null;
       }
     }
 
@@ -436,7 +436,7 @@ namespace Janus.Windows.GridEX.UITestExtension
     {
       get
       {
-        for (IUITechnologyElement parent = (IUITechnologyElement) this; parent != null; parent = this.TechnologyManager.GetParent(parent))
+        for (IUITechnologyElement parent = this; parent != null; parent = this.TechnologyManager.GetParent(parent))
         {
           // Each step checks whether the next parent is the cell, so the result is the element
           // just below the cell.
@@ -459,7 +459,7 @@ namespace Janus.Windows.GridEX.UITestExtension
             return cellEditorElement;
           }
         }
-        return (CellEditorElement) null;
+        return null;
       }
     }
   }
@@ -467,21 +467,21 @@ namespace Janus.Windows.GridEX.UITestExtension
   public class ComboDropDownElement : JanusTechnologyElementBase
   {
     internal ComboDropDownElement(JanusEditTechnologyManager technologyManager, IUITechnologyElement innerElement)
-      : base((UITechnologyManager) technologyManager, innerElement)
+      : base(technologyManager, innerElement)
     {
-      this.SetOption(UITechnologyElementOption.ForceRealClick, (object) false);
+      this.SetOption(UITechnologyElementOption.ForceRealClick, false);
     }
 
     internal JanusEditElement ParentCombo
     {
       get
       {
-        for (IUITechnologyElement parent = (IUITechnologyElement) this; parent != null; parent = this.TechnologyManager.GetParent(parent))
+        for (IUITechnologyElement parent = this; parent != null; parent = this.TechnologyManager.GetParent(parent))
         {
           if (parent is JanusEditElement)
             return parent as JanusEditElement;
         }
-        return (JanusEditElement) null;
+        return null;
       }
     }
   }
@@ -489,7 +489,7 @@ namespace Janus.Windows.GridEX.UITestExtension
   public class EditButtonElement : JanusTechnologyElement
   {
     internal EditButtonElement(GridEXTechnologyManager technologyManager, IUITechnologyElement innerElement)
-      : base((UITechnologyManager) technologyManager, innerElement)
+      : base(technologyManager, innerElement)
     {
     }
   }
@@ -522,9 +522,9 @@ namespace Janus.Windows.GridEX.UITestExtension
   public class GridEXButtonElement : JanusTechnologyElement
   {
     internal GridEXButtonElement(GridEXTechnologyManager technologyManager, IUITechnologyElement innerElement)
-      : base((UITechnologyManager) technologyManager, innerElement)
+      : base(technologyManager, innerElement)
     {
-      this.SetOption(UITechnologyElementOption.ForceRealClick, (object) true);
+      this.SetOption(UITechnologyElementOption.ForceRealClick, true);
     }
 
     /// <summary>
@@ -533,7 +533,7 @@ namespace Janus.Windows.GridEX.UITestExtension
     /// </summary>
     public override void EnsureVisibleByScrolling(int pointX, int pointY, ref int outpointX, ref int outpointY)
     {
-      GridEXCellElement gridExCellElement = this.TechnologyManager.GetParent((IUITechnologyElement) this) as GridEXCellElement;
+      GridEXCellElement gridExCellElement = this.TechnologyManager.GetParent(this) as GridEXCellElement;
       if (gridExCellElement != null)
         gridExCellElement.EnsureVisibleByScrolling(pointX, pointY, ref outpointX, ref outpointY);
       else
@@ -544,9 +544,9 @@ namespace Janus.Windows.GridEX.UITestExtension
   public class GridEXCellElement : JanusTechnologyElement
   {
     internal GridEXCellElement(GridEXTechnologyManager technologyManager, IUITechnologyElement innerElement)
-      : base((UITechnologyManager) technologyManager, innerElement)
+      : base(technologyManager, innerElement)
     {
-      this.SetOption(UITechnologyElementOption.ForceRealClick, (object) true);
+      this.SetOption(UITechnologyElementOption.ForceRealClick, true);
     }
 
     public override void EnsureVisibleByScrolling(int pointX, int pointY, ref int outpointX, ref int outpointY)
@@ -615,7 +615,7 @@ namespace Janus.Windows.GridEX.UITestExtension
     {
       get
       {
-        IUITechnologyElement parent = (IUITechnologyElement) this;
+        IUITechnologyElement parent = this;
         while (parent != null)
         {
           if (string.CompareOrdinal(parent.ControlTypeName, ControlType.Table.Name) == 0)
@@ -629,7 +629,7 @@ namespace Janus.Windows.GridEX.UITestExtension
           if (parent == null || parent.WindowHandle != this.WindowHandle)
             break;
         }
-        return (GridEXTableElement) null;
+        return null;
       }
     }
   }
