@@ -362,13 +362,13 @@ namespace Janus.Windows.GridEX.UITestExtension
     public override int GetHashCode()
     {
       // A null Name or ControlTypeName contributes 0 to the hash.
-      int num1 = 0;
-      int num2 = 0;
+      int nameHash = 0;
+      int controlTypeHash = 0;
       if (this.Name != null)
-        num1 = this.Name.GetHashCode();
+        nameHash = this.Name.GetHashCode();
       if (this.ControlTypeName != null)
-        num2 = this.ControlTypeName.GetHashCode();
-      return num1 ^ num2;
+        controlTypeHash = this.ControlTypeName.GetHashCode();
+      return nameHash ^ controlTypeHash;
     }
   }
   [ComVisible(true)]
