@@ -204,16 +204,16 @@ namespace Janus.Windows.GridEX.UITestExtension
         public override int GetControlSupportLevel(IntPtr windowHandle)
         {
             // This manager claims a window with level 200 only when the MSAA manager also supports
-            // it (level above 1) and the handle is an edit base, its inner control or a combo
+            // it (level above the default) and the handle is an edit base, its inner control or a combo
             // drop-down. For every other window it returns 0, so other managers handle it.
             int result = InnerManager.GetControlSupportLevel(windowHandle);
 
-            if (result > 1)
+            if (result > (int)ControlSupportLevel.DefaultSupport)
             {
                 if (windowHandle.IsEditBase() || windowHandle.IsEditBaseInnerControl() || windowHandle.IsDropDownInCombo())
                     return 200;
             }
-            return 0;
+            return (int)ControlSupportLevel.NoSupport;
         }
 
         /// <summary>
@@ -234,8 +234,7 @@ namespace Janus.Windows.GridEX.UITestExtension
         /// <returns>The element found.</returns>
         public override IUITechnologyElement GetElementFromPoint(int pointX, int pointY)
         {
-            IUITechnologyElement element = GetElement(InnerManager.GetElementFromPoint(pointX, pointY));
-            return element;
+            return GetElement(InnerManager.GetElementFromPoint(pointX, pointY));
         }
 
         /// <summary>
@@ -287,20 +286,20 @@ namespace Janus.Windows.GridEX.UITestExtension
         {
             // Wrappers created by this extension keep their own parent, so no MSAA walk is needed
             // for them.
-            var element1 = element as JanusTechnologyElementBase;
-            if (element1 != null)
+            var janusElement = element as JanusTechnologyElementBase;
+            if (janusElement != null)
             {
-                return element1._parent;
+                return janusElement._parent;
             }
 
             // The element must be ready before MSAA is asked for its parent.
             element.WaitForReady();
             IUITechnologyElement innerElement = element.GetMSAAElement();
-            IUITechnologyElement val = InnerManager.GetParent(innerElement);
+            IUITechnologyElement msaaParent = InnerManager.GetParent(innerElement);
             // A null parent means the tree root was reached. It is passed back unchanged rather
             // than wrapped.
-            if (val == null) return null;
-            return GetElement(val);
+            if (msaaParent == null) return null;
+            return GetElement(msaaParent);
 
         }
 
@@ -423,21 +422,21 @@ namespace Janus.Windows.GridEX.UITestExtension
 
                 // Native elements are expected as an object array with the IAccessible at index 0.
                 // Any other shape falls through to null.
-                object[] o = element.NativeElement as object[];
+                object[] nativeElement = element.NativeElement as object[];
 
-                if (o != null && o.Length > 0)
+                if (nativeElement != null && nativeElement.Length > 0)
                 {
-                    IAccessible obj = o[0] as IAccessible;
+                    IAccessible accessible = nativeElement[0] as IAccessible;
 
-                    if (obj != null)
+                    if (accessible != null)
                     {
-                        IUITechnologyElement val;
+                        IUITechnologyElement foundElement;
 
                         if (string.Equals(controlType, "EDIT", StringComparison.OrdinalIgnoreCase)) //Search for the INNER Text Box
                         {
                             // The text box may sit one or two Text levels below the edit. The
                             // deepest one found is used.
-                            IAccessible innerControl = Utilities.FindAccessibleChildrenByType(obj, System.Windows.Forms.AccessibleRole.Text);
+                            IAccessible innerControl = Utilities.FindAccessibleChildrenByType(accessible, System.Windows.Forms.AccessibleRole.Text);
                             if (innerControl != null)
                             {
                                 IAccessible innerControl2 = Utilities.FindAccessibleChildrenByType(innerControl, System.Windows.Forms.AccessibleRole.Text);
@@ -447,20 +446,20 @@ namespace Janus.Windows.GridEX.UITestExtension
                                 {
                                     // Child id 0 in the pair refers to the accessible object
                                     // itself, not to one of its simple children.
-                                    val = GetElementFromNativeElement(new object[] { innerControl, 0 });
-                                    if (val != null)
-                                        return new object[] { val };
+                                    foundElement = GetElementFromNativeElement(new object[] { innerControl, 0 });
+                                    if (foundElement != null)
+                                        return new object[] { foundElement };
                                 }
                             }
                         }
                         else if (string.Equals(controlType, Microsoft.VisualStudio.TestTools.UITesting.ControlType.ComboBox.Name, StringComparison.OrdinalIgnoreCase))//Search for the Combo
                         {
-                            IAccessible innerControl = Utilities.FindAccessibleChildrenByType(obj, System.Windows.Forms.AccessibleRole.ComboBox);
+                            IAccessible innerControl = Utilities.FindAccessibleChildrenByType(accessible, System.Windows.Forms.AccessibleRole.ComboBox);
                             if (innerControl != null)
                             {
-                                val = GetElementFromNativeElement(new object[] { innerControl, 0 });
-                                if (val != null)
-                                    return new object[] { val };
+                                foundElement = GetElementFromNativeElement(new object[] { innerControl, 0 });
+                                if (foundElement != null)
+                                    return new object[] { foundElement };
                             }
                         }
                         else if (string.Equals(controlType, Microsoft.VisualStudio.TestTools.UITesting.ControlType.Button.Name, StringComparison.OrdinalIgnoreCase))//Search for Edit Button
@@ -468,17 +467,17 @@ namespace Janus.Windows.GridEX.UITestExtension
                             // The edit button is a sibling of the edit, not its child, so the
                             // search moves up to the parent first. The dynamic call reads
                             // accParent through late-bound COM.
-                            dynamic editContol = obj;
-                            obj = editContol.accParent;
+                            dynamic editControl = accessible;
+                            accessible = editControl.accParent;
 
-                            IAccessible innerControl = Utilities.FindAccessibleChildrenByType(obj, System.Windows.Forms.AccessibleRole.PushButton);
+                            IAccessible innerControl = Utilities.FindAccessibleChildrenByType(accessible, System.Windows.Forms.AccessibleRole.PushButton);
                           
                             
                             if (innerControl != null)
                             {
-                                val = GetElementFromNativeElement(new object[] { innerControl, 0 });
-                                if (val != null)
-                                    return new object[] { val };
+                                foundElement = GetElementFromNativeElement(new object[] { innerControl, 0 });
+                                if (foundElement != null)
+                                    return new object[] { foundElement };
                             }
                         }
 
